@@ -617,7 +617,7 @@ RetVoltages:
 	''' </summary>
 	Public Function T_pe(ByVal P As Double, ByVal E As Double, ByVal refr As String, Optional ByRef SpecificHeat As Double = 0) As Double
 		If blnMetricUnits Then
-			E = CDbl(objclsRefrigProps.Cnvrt(E, "KJKGKtoBTULB"))
+			E = CDbl(objclsRefrigProps.Cnvrt(E, "KJKGtoBTULB"))
 			P = CDbl(objclsRefrigProps.Cnvrt(P, "PAtoPSI"))
 			P = P * 100 * 1000
 		End If
@@ -629,7 +629,7 @@ RetVoltages:
 	End Function
 	Public Function SpecificHeat_pe(ByVal P As Double, ByVal E As Double, ByVal refr As String) As Double
 		If blnMetricUnits Then
-			E = CDbl(objclsRefrigProps.Cnvrt(E, "KJKGKtoBTULB"))
+			E = CDbl(objclsRefrigProps.Cnvrt(E, "KJKGtoBTULB"))
 			P = CDbl(objclsRefrigProps.Cnvrt(P, "PAtoPSI"))
 			P = P * 100 * 1000
 		End If
@@ -1247,14 +1247,13 @@ RetVoltages:
 	End Function
 
 	''' <summary>
-	''' The inner result is not returned. Callers get Nothing unless the call throws, in which case
-	''' they get "NA".
+	''' Returns the inner result, or "NA" when the call throws.
 	''' </summary>
 	Public Function CalcDischargeTemp(ByVal strRefrigerant As String, ByVal dblEvapTemp As Double, ByVal dblCondTemp As Double, ByVal dblRG As Double, _
 									  ByVal dblSubcooling As Double, ByVal dblRefrigerantMassFlowRate As Double, ByVal intCapacity As Integer, ByVal intPower As Integer, _
 									  ByVal strProductType As String, ByVal dblAmbientTemp As String, ByVal strAppCode As String, ByVal Model As String, Optional ByVal IsEVI As Boolean = False, Optional ByVal dblSET As Double = 0, Optional ByVal dblCondenserExitSubcooling As Double = 0, Optional ByVal dblInjectionFlowRate As Double = 0, Optional ByVal dblInjectionPressure As Double = 0) As String
 		Try
-			objclsCalculations.CalcDischargeTemp_(strRefrigerant, dblEvapTemp, dblCondTemp, dblRG, _
+			Return objclsCalculations.CalcDischargeTemp_(strRefrigerant, dblEvapTemp, dblCondTemp, dblRG, _
 						dblSubcooling, dblRefrigerantMassFlowRate, intCapacity, intPower, strProductType, _
 						dblAmbientTemp, strAppCode, Model, IsEVI, dblSET, dblCondenserExitSubcooling, dblInjectionFlowRate, _
 						dblInjectionPressure)

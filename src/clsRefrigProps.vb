@@ -114,7 +114,7 @@ Enthalpy_L_Err:
         On Error GoTo Enthalpy_V_Err
         NewTemperature = Cnvrt(Temperature, "FtoK")
         Call SATTdll(NewTemperature, mf(1), 2, p, Dl, Dv, xliq(1), xvap(1), ierr, herr, 255)
-        Call ENTHALdll(NewTemperature, Dl, mf(1), Result)
+        Call ENTHALdll(NewTemperature, Dv, mf(1), Result)
         Call WMOLdll(mf(1), wm)
         Result = Result / wm
         If ierr <> 0 Then Result = -999
@@ -757,12 +757,12 @@ Entropy_V_Err:
             Next
             ierr = 0
             Select Case RefrigerantName
-                Case "R12", "R22", "R32", "R134a", "R134A", "R123", "R290", "R600a", "R744", "R717"
+                Case "R12", "R22", "R32", "R134a", "R134A", "R123", "R290", "R600A", "R744", "R717"
                     ' REFPROP fluid file names for the pure refrigerants.
                     Select Case RefrigerantName
                         Case "R290"
                             hfldnme = "PROPANE.FLD"
-                        Case "R600a"
+                        Case "R600A"
                             hfldnme = "ISOBUTAN.FLD"
                         Case "R744"
                             hfldnme = "CO2.FLD"

@@ -154,7 +154,7 @@ Partial Public Class clsTemplates
                     Teh1 = jj
                     d_low = 1
                 End If
-                If d_high = 1 Then
+                If d_low = 1 Then
                 Else
                     Teh = Te_low
                     Teh1 = jj
