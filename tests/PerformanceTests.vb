@@ -150,6 +150,17 @@ Public Class PerformanceTests
     End Sub
 
     <Fact>
+    Public Sub J8_IncludeDLT_RatingRowsShowTheDischargeTemperature()
+        Dim perf As clsPerfdll = Loaded("22")
+        perf.IncludeDLT = True
+        perf.AmbientTemp = "95"
+        perf.Model = "3PA3R10ME-TFD"
+        Dim row() As String = perf.RatingTable("|20|", "|120|", "22", 65, 15, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, 460, 3, "D", 0, Env, "|", "", "S", False, "", "", "", "", 0, 0, 0, "", False, "").Split("|"c).Single(Function(entry) entry.StartsWith("20;")).Split(";"c)
+        Assert.Equal("D", perf.RatingTable("|20|", "|120|", "22", 65, 15, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, 460, 3, "D", 0, Env, "|", "", "S", False, "", "", "", "", 0, 0, 0, "", False, "").Split(";"c)(7))
+        Assert.Equal(CDbl(perf.CalcDischargeTemp("22", 20, 120, 65, 15, CDbl(row(5)), CDbl(row(2)), CDbl(row(3)), "D", "95", "", "3PA3R10ME-TFD")), CDbl(row(7)))
+    End Sub
+
+    <Fact>
     Public Sub J14_TableHeaders_LabelTheRatingConditions()
         Dim perf As New clsPerfdll()
         Dim h() As String = perf.TableHeaders("3PA3R10ME-TFD", "22", "RG", "MD", "", "N", "TFD", "460-3-60", "PP1", 15, 15, 65, 65, 20, False, 95, False, "", "", "", "No", 0, "No", "H4", "HCFC-22", 5, 60, 3, "D", 230).Split("|"c)
