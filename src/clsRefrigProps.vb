@@ -40,8 +40,8 @@ Public Class clsRefrigProps
         ' Phase flag 2 requests the dew point. The Refrigerant argument is not read, so the result
         ' uses whichever fluid was last loaded by SetRefrigerant10 or InitializeRefProp.
         Call SATTdll(NewTemperature, mf(1), 2, Result, Dl, Dv, xliq(1), xvap(1), ierr, herr, 255)
-        If ierr <> 0 Then Result = -999
         P_Dew = Cnvrt(Result * 1000, "PAtoPSI")
+        If ierr <> 0 Then P_Dew = -999
         Exit Function
 
 P_Dew_Err:
@@ -62,8 +62,8 @@ P_Dew_Err:
         ' mol/L times g/mol gives kg/m3. For example, 1200 kg/m3 inverts to 0.000833 m3/kg, which
         ' is about 0.01335 ft3/lb after M3KGtoCUFTLB.
         Dl = Dl * wm
-        If ierr <> 0 Then Dv = -999
         V_Liq = Cnvrt(1 / Dl, "M3KGtoCUFTLB")
+        If ierr <> 0 Then V_Liq = -999
         Exit Function
 
 V_Liq_Err:
@@ -161,8 +161,8 @@ Enthalpy_V_Err:
             If ierr = 0 Then Exit For
         Next
 
-        If ierr <> 0 Then T_ps = -999
         T_ps = Cnvrt(Delta, "KtoF")
+        If ierr <> 0 Then T_ps = -999
         Exit Function
 
 T_ps_Err:
@@ -226,10 +226,10 @@ T_ps_Err:
             Call PSFLSHdll(Pressure, Entropy, mf(1), Infinity, d, Dl, Dv, xliq(1), xvap(1), q, e, h, cvcalc, cpcalc, w, ierr, herr, 255)
         End If
 
-        If ierr <> 0 Then E_ps = -999
         ' Get mass specific enthalpy from REFPROP output.
         h = h / wm
         E_ps = Cnvrt(h, "KJKGtoBTULB")
+        If ierr <> 0 Then E_ps = -999
         Exit Function
 
 E_ps_Err:
@@ -263,11 +263,11 @@ E_ps_Err:
             If ierr = 0 Then Exit For
         Next
 
-        If ierr <> 0 Then SpecificHeat_pe = -999
         ' cp from REFPROP is in J/(mol·K). Dividing by 4.184 × molar mass gives J/(g·K) over
         ' 4.184, which is numerically Btu/(lb·R). For example, 100 J/(mol·K) at 100 g/mol gives
         ' 0.239.
         SpecificHeat_pe = cpcalc * (4.184 * wm) ^ -1
+        If ierr <> 0 Then SpecificHeat_pe = -999
         Exit Function
 
 SpecificHeat_pe_Err:
@@ -305,8 +305,8 @@ SpecificHeat_pe_Err:
         ' The specific heat output comes from the last flash attempt, even when every attempt
         ' returned an error.
         SpecificHeat = cpcalc * (4.184 * wm) ^ -1
-        If ierr <> 0 Then T_pe = -999
         T_pe = Cnvrt(t, "KtoF")
+        If ierr <> 0 Then T_pe = -999
         Exit Function
 
 T_pe_Err:
@@ -404,6 +404,7 @@ T_Bubble_Err:
         NewPressure = Cnvrt(Pressure, "PSItoPA") / 1000
         Call SATPdll(NewPressure, mf(1), 2, Result, Dl, Dv, xliq(1), xvap(1), ierr, herr, 255)
         T_Dew = Cnvrt(Result, "KtoF")
+        If ierr <> 0 Then T_Dew = -999
         Exit Function
 
 T_Dew_Err:
@@ -597,9 +598,9 @@ Entropy_V_Err:
             Case Is = "BTUHtokCalh" ' BTU/Hr to kcal/Hr
                 OutputValue = Inpt * 0.251995697896749
             Case Is = "M3StoCFTH"
-                OutputValue = Inpt / 0.00787
+                OutputValue = Inpt / 0.00000787
             Case Is = "CFTHtoM3S"
-                OutputValue = Inpt * 0.00787
+                OutputValue = Inpt * 0.00000787
             Case Is = "EERtoCOP"
                 ' EER in Btu/Wh times 0.29307 gives COP. For example, 10 EER gives a COP of 2.93.
                 OutputValue = Inpt * 0.29307112
@@ -1083,7 +1084,7 @@ Entropy_V_Err:
 
                     nc = 5
                 Case Is = "R449A"
-                    hmxnme = MixturesDirectory + "R448A.mix"
+                    hmxnme = MixturesDirectory + "R449A.mix"
                     hfld = FluidsDirectory + "R32.FLD|" + FluidsDirectory + "R125.FLD|" + FluidsDirectory + "R1234YF.FLD|" + FluidsDirectory + "R134A.FLD|"
 
                     mf(1) = 0.407364566995509  '32
@@ -1187,11 +1188,11 @@ Entropy_V_Err:
 
             Call WMOLdll(mf(1), wm)
 
-            ' d × molar mass gives the mass density in kg/m3. No inversion is done, so the value
-            ' returned is a density, not a specific volume.
+            ' d × molar mass gives the mass density in kg/m3, which is inverted to give the
+            ' specific volume.
             d = d * wm
 
-            SuperHeatVolume_ = d
+            SuperHeatVolume_ = Cnvrt(1 / d, "M3KGtoCUFTLB")
 
         Catch ex As Exception
 

@@ -58,6 +58,15 @@ Public Class PropertyTests
     End Sub
 
     <Fact>
+    Public Sub J2_AboveTheCriticalPoint_GivesTheFailureValue()
+        Dim perf As clsPerfdll = Loaded("R22")
+        Assert.Equal(-999, perf.P_Dew_("", 210))
+        Assert.Equal(-999, perf.T_Dew_("", 800))
+        Assert.Equal(-999, perf.V_Liq_("", 210))
+        Assert.InRange(CDbl(New clsRefrigProps().Cnvrt(1, "M3StoCFTH")), 126000, 128000)
+    End Sub
+
+    <Fact>
     Public Sub J2_MetricUnits_GiveTheImperialValuesConverted()
         Dim perf As clsPerfdll = Loaded("R22")
         Dim psia As Double = perf.P_Dew_("", 40)
@@ -94,6 +103,7 @@ Public Class PropertyTests
         Assert.Equal(60, perf.T_ps_("", 83, s), 1)
         Assert.Equal(perf.E_tp(60, 83, ""), perf.E_ps(83, s, ""), 1)
         Near(0.16, perf.SpecificHeat_pe(83, 115, ""), 0.15)
+        Assert.Equal({-999, -999, -999, -999}, {perf.T_pe(0, 60, ""), perf.SpecificHeat_pe(0, 60, ""), perf.T_ps_("", 0, s), perf.E_ps(0, s, "")})
         Dim e, entropy, density As Double
         perf.ThermalQty("", 83, 2, e, entropy, density)
         Assert.Equal(hv, e, 6)
