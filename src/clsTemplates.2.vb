@@ -99,7 +99,7 @@ Partial Public Class clsTemplates
                         Temp_File = "HT_134a_Hermetic"
 
                     Case "12"
-                        Prod_lit = "COPELAWELD®  HFC-" & Refrigerant
+                        Prod_lit = "COPELAWELD®  CFC-" & Refrigerant
                         Comp_lit = "COMPRESSOR"
                         ' JRE and JRL are tested before the single-letter prefixes.
                         If UCase(Mid(Model, 1, 3)) = "JRE" Or _
@@ -305,8 +305,9 @@ Partial Public Class clsTemplates
                             Temp_File = "HT_404A_Scroll_KC"
                         ElseIf UCase(Mid(Model, 1, 6)) = "ZB95KC" _
                             Or UCase(Mid(Model, 1, 7)) = "ZB114KC" Then
-                            ' Any 404A or 507 model not caught above leaves Temp_File as Nothing.
                             Temp_File = "HT_404A_Scroll_KC_S"
+                        Else
+                            Temp_File = "HT_404A_Scroll"
                         End If
 
                 End Select

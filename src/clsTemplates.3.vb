@@ -78,7 +78,7 @@ Partial Public Class clsTemplates
                         SubTitle = "COMPRESSOR"
                         templateName = "LT_502_Hermetic"
                     Case "12"
-                        MainTitle = "COPELAWELD®  HCFC-" & Refrigerant
+                        MainTitle = "COPELAWELD®  CFC-" & Refrigerant
                         SubTitle = "COMPRESSOR"
                         templateName = "LT_12_Hermetic"
                     Case "290"
@@ -213,7 +213,7 @@ Partial Public Class clsTemplates
                             ' prefix differs between 448A/449A and the others.
                             Case "404A", "507", "448A", "449A"
                                 If UCase(Trim(Refrigerant)) = "448A" Or UCase(Trim(Refrigerant)) = "449A" Then
-                                    MainTitle = "HF0-" & Refrigerant
+                                    MainTitle = "HFO-" & Refrigerant
                                     SubTitle = "VALRERIX SCROLL®"
                                 Else
                                     MainTitle = "HFC-" & Refrigerant
@@ -232,7 +232,7 @@ Partial Public Class clsTemplates
                                 If Model.ToUpper.StartsWith("ZB") And (InStr(2, Model, "KCU") > 1) Then
                                     MainTitle = "HC-" & Refrigerant
                                     SubTitle = "VALRERIX SCROLL®"
-                                    templateName = " LT_290_Scroll"
+                                    templateName = "LT_290_Scroll"
                                 End If
                         End Select
                 End Select

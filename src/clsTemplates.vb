@@ -302,7 +302,7 @@ Partial Public Class clsTemplates
                         ' 1 means "KCE" was found; "ZH12KCE" gives 5. And does not short-circuit,
                         ' so both tests always run, and a Nothing Model throws at ToUpper.
                         If Model.ToUpper.StartsWith("ZH") And InStr(2, Model, "KCE") > 1 Then
-                            Refrigrenvedex = "HCFC-" & Refrigerant
+                            Refrigrenvedex = "HFC-" & Refrigerant
                             Comptype = "VALRERIX SCROLL®"
                             TemplateName = "HR_134a_Scroll"
                         End If

@@ -251,7 +251,7 @@ Partial Public Class clsTemplates
                         If CheckForSpecter(Model) Then
                             strAppDesc = "HFC-" & Refrigerant
                             strGroupName = "VALRERIX SCROLL®"
-                            strName = "AC_13`4a_SpecterScroll"
+                            strName = "AC_134a_SpecterScroll"
                         ElseIf Mid(Model, 3, 1) = "V" Or Mid(Model, 4, 1) = "V" Then
                             strAppDesc = "HFC-" & Refrigerant
                             strGroupName = "VALRERIX SCROLL®"

@@ -16,6 +16,10 @@ Public Class TemplateTests
                      perf.SelectTemplateFromDB("MD", "D", "448A", "3PA3R10ME-TFD", "No", "No", "No", "No", "TFD", 3, 460, "60", "TFD", "MD_410A"))
         Assert.Equal("|0|0|0|0|", perf.SelectTemplateFromDB("MD", "D", "410A", "3PA3R10ME-TFD", "No", "No", "No", "No", "TFD", 3, 460, "60", "TFD", "0"))
         Assert.Equal("HCFC", perf.SelectRefType("22"))
+        Assert.StartsWith("|HT_404A_Scroll|HFC-404A|", perf.SelectTemplate("HT", "Z", "404A", "ZB15KCE-TFD", "No", "No", "No", "No", "TFD", 3, 460, "60", "TFD", ""))
+        Assert.StartsWith("|LT_290_Scroll|HC-290|", perf.SelectTemplate("LT", "Z", "290", "ZB38KCU-TFD", "No", "No", "No", "No", "TFD", 3, 460, "60", "TFD", ""))
+        Assert.StartsWith("|HR_134a_Scroll|HFC-134A|", perf.SelectTemplate("HR", "Z", "134A", "ZH12KCE-TFD", "No", "No", "No", "No", "TFD", 3, 460, "60", "TFD", ""))
+        Assert.StartsWith("|AC_134a_SpecterScroll|HFC-134A|", perf.SelectTemplate("AC", "Z", "134A", "ZZ12KCE-TFD", "No", "No", "No", "No", "TFD", 3, 460, "60", "TFD", ""))
     End Sub
 
     <Fact>
