@@ -1,7 +1,7 @@
 Partial Public Class Form1
     ''' <summary>
-    ''' One instance lives with the form, so MetricUnits set in Button1_Click stays True on later
-    ''' clicks, including for the first ThermalQty call.
+    ''' One instance lives with the form. Button1_Click clears MetricUnits before its imperial
+    ''' calls, so each click gives the same results.
     ''' </summary>
     Dim objperf As New clsPerfdll()
 
@@ -12,6 +12,7 @@ Partial Public Class Form1
 
         sTemplate = objperf.SelectTemplate("MD", "D", "410A", "3PA3R10ME-TFD", "No", "No", "No", "No", "TFD", 3, 460, "60", "TFD", "")
         objperf.InitializeRefProps()
+        objperf.MetricUnits = False
 
         MessageBox.Show(objperf.T_pe(63.04107938582891, 41.89495146834604, refprop, 0))
         MessageBox.Show(objperf.Quality(64.2973557, 45.09553, refprop))

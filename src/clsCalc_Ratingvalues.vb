@@ -528,7 +528,7 @@ Public Class clsCalc_Ratingvalues
                             Case "TEE"
                                 DetermineVoltageValue = "575-3-60             -TEE"
                             Case "TED"
-                                DetermineVoltageValue = "460-3-60             -TEE"
+                                DetermineVoltageValue = "460-3-60             -TED"
                             Case "TA5"
                                 DetermineVoltageValue = "200/230-3-60       -TA5"
                         End Select
@@ -861,11 +861,13 @@ Public Class clsCalc_Ratingvalues
                     If varTmpNum < 75 Then
                         ' Below 75 the rating keeps one decimal.
                         varTmpNum = Round(varValue, 1)
+                        varCeiling = 0
                     ElseIf varTmpNum >= 75 And varTmpNum < 150 Then
                         ' Dividing by 5, keeping one decimal and multiplying back gives the
                         ' nearest 0.5. Example: 98.37 / 5 = 19.674, which rounds to 19.7 and gives
                         ' 98.5.
                         varTmpNum = Round(varValue / 5, 1) * 5
+                        varCeiling = 0
                     ElseIf varTmpNum >= 150 And varTmpNum < 1000 Then
                         SUB_Nearest(1)
                         varCeiling = 1

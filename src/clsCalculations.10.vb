@@ -158,7 +158,7 @@ Partial Public Class clsCalculations
 
             strRefrigerant = strRefrigerant.Replace("-", "")
 
-            If strProductType.ToLower() = "h" And Model.ToLower.StartsWith("cr") Or Model.ToLower.StartsWith("cs") Or Model.ToLower.StartsWith("cf") Or Model.ToLower.StartsWith("cp") Then
+            If strProductType.ToLower() = "h" And (Model.ToLower.StartsWith("cr") Or Model.ToLower.StartsWith("cs") Or Model.ToLower.StartsWith("cf") Or Model.ToLower.StartsWith("cp")) Then
                 ' Returns before the conversions below, so this path neither converts flow rates
                 ' nor reports °C.
                 dumX = CalcDischargeTemp_Hermetic(strRefrigerant, dblEvapTemp, dblCondTemp, dblRG, dblRefrigerantMassFlowRate, intPower)

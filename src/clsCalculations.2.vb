@@ -144,6 +144,10 @@ Partial Public Class clsCalculations
                 If UseMetric = True Then
                     FirstSatSucPressure = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt((Tc), "CtoF"))
                     SecondSatSucPressure = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt((Te), "CtoF"))
+                    ' The 407C blocks below work in °F, as the calculation inside the envelope does.
+                    Te = objclsRefrigProps.Cnvrt(Te, "CtoF")
+                    Tc = objclsRefrigProps.Cnvrt(Tc, "CtoF")
+                    SC = SC * 9 / 5
                 Else
                     FirstSatSucPressure = objclsRefrigProps.P_Dew(refr, (Tc))
                     SecondSatSucPressure = objclsRefrigProps.P_Dew(refr, (Te))

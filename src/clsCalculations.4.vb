@@ -99,6 +99,10 @@ ByVal Phase As Integer, ByVal ProdType As String, ByVal CFH As Double, ByVal Env
                 If UseMetric Then
                     Pd_c = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt(Tc, "CtoF"))
                     Pd_e = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt(Te, "CtoF"))
+                    ' The 407C blocks below work in °F, as the calculation inside the envelope does.
+                    Te = objclsRefrigProps.Cnvrt(Te, "CtoF")
+                    Tc = objclsRefrigProps.Cnvrt(Tc, "CtoF")
+                    SC = SC * 9 / 5
 
                 Else
                     Pd_c = objclsRefrigProps.P_Dew(refr, Tc)

@@ -5,7 +5,7 @@ Partial Public Class clsCalculations
 
     Public Function PerfVals_CO2_(ByVal TestedVolts As String, ByVal Freq As Integer, ByVal UseVoltCode As String, ByVal phase As Integer, ByVal ProdType As String, ByVal dblRG_File As Double, ByVal dblSH_File As Double, ByVal ConstSH As String, ByVal dblEvapTemp As Double, ByVal dblCondTemp As Double, ByVal dblSHTemp As Double, ByVal dblRGTemp As Double, ByVal dblSubcooling As Double, ByVal ww As String, ByVal aa As String, ByVal mm As String, ByVal dblEvapSH As Double, ByVal strEnvString As String, ByVal RestrictEnvString As String, ByVal IsTranscritical As Boolean, ByVal dblDischargePress As Double, ByVal IsMetric As Boolean, ByVal strCapUnit As String, ByVal strMFUnit As String, Optional ByVal IsAuto As Boolean = False, Optional ByVal IsFromFullMatrix As Boolean = False) 'EFF1804 ADD IsFromFullMatrix
         ' Any exception, such as a non-numeric coefficient or more than ten of them, is caught
-        ' here. The function then returns Nothing instead of a result string.
+        ' here. The function then returns "|0|".
         Try
             Dim dblKW_Subdef As Double
             Dim dblBFuel As Double()
@@ -312,6 +312,7 @@ Partial Public Class clsCalculations
 
 
         Catch ex As Exception
+            Return "|0|"
         End Try
 
     End Function

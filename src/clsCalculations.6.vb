@@ -157,6 +157,9 @@ Partial Public Class clsCalculations
                         dblDEWMED_LH = p_mid
                         DoubleDel = dblDEWMED_LH
                     ElseIf refr = "744" And Left(UseTemplate, 2).ToLower() = "tc" Then
+                        ' A temperature in none of the bands below is labelled with the caller's
+                        ' discharge pressure in psi, the one PerfVals_CO2_ uses for it.
+                        DoubleDel = dblDischargePress
                         If UseMetric = True Then
                             blnIsTc = True
                             Dim temparray As Double = Press(intFirstLoop)
@@ -401,7 +404,7 @@ Partial Public Class clsCalculations
                         End If
                         PerfHeader = PerfVals_CO2_(TestedVolts, Freq, UseVoltCode, Phase, ProdType, RG_File, SH_File, ConstSH,
                                                     vaporpress, tempsat, temp2, temp1, SC, ww, aa, mm, temp2, EnvString, RestrictEnvString,
-                                              IsTranscritical, DoubleDel, UseMetric, CapUnits, MFUnits, True, True)
+                                              IsTranscritical, dblDischargePress, UseMetric, CapUnits, MFUnits, True, True)
                     Else
                         ' ProdType here is the parameter, which hides the class field of the same
                         ' name. It becomes "D_Correction" only for this call on "L" templates. It

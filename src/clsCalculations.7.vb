@@ -148,6 +148,7 @@ Partial Public Class clsCalculations
                 If UCase(ConstSH) = "Y" Or UCase(ConstSH) = "YES" Then
                     'use superheat from databank
                     RG_File = Te + SH_File
+                    Gr_last_stage = RG_File
                 Else
                     Gr_last_stage = RG_File
                 End If
@@ -238,8 +239,8 @@ Partial Public Class clsCalculations
 
             'Check to see if conditions are outside of the restricted compressor operating envelope
             If Restrict_Env_Flag = 1 Then
-                ' A result of 0 against the restricted envelope sets status 3. The imperial branch
-                ' below keeps that status instead of overwriting it with 1.
+                ' A result of 0 against the restricted envelope sets status 3. Both unit branches
+                ' below keep that status instead of overwriting it with 1.
                 If (objclsTemplates.outsideEnv_(Te, Tc, Restrict_Env_Flag, RestrictEnvString) = 0) Then
                     RestrictionNotes = EnvelopeRestrictionNotes
                     RestrictionNotes = "Envelope Restrictions will be shown here."
@@ -254,6 +255,9 @@ Partial Public Class clsCalculations
             ' Te and Tc are already in °F here, unlike the outside-limits branch, which converts
             ' them before calling P_Dew.
             Pdew = objclsRefrigProps.P_Dew(refr, Te)
+            If ((Pdewc = -999) Or (Pdew = -999)) Then
+                GoTo NoData
+            End If
 
             ' Bubble temperature at the condensing dew pressure; the liquid temperatures below are
             ' offsets from it, such as TBubc - CondSC and TBubc - 10.
@@ -400,7 +404,9 @@ Partial Public Class clsCalculations
 
             'convert data to metric if necessary
             If UseMetric = True Then
-                Outputs(0) = 1
+                If Outputs(0) <> 3 Then
+                    Outputs(0) = 1
+                End If
                 Outputs(7) = Format(Math.Round(objclsRefrigProps.Cnvrt(Pdew, "PSItoBAR"), 1), "###.0")
                 'convert pressures to bars
                 Outputs(8) = Math.Round(objclsRefrigProps.Cnvrt(Pdewc, "PSItoBAR"), 0)       'discharge pressure

@@ -178,6 +178,7 @@ Partial Public Class clsCalculations
                 SC = SC_File
                 If UCase(ConstSH) = "Y" Or UCase(ConstSH) = "YES" Then
                     RG_File = Te + SH_File
+                    TempTc = RG_File
                 Else
                     TempTc = RG_File
                 End If
@@ -252,6 +253,10 @@ Partial Public Class clsCalculations
 
             Evap = objclsRefrigProps.P_Dew(refr, Tc)          'sat pressure for temp = Tc data
             Suct_Comp_Zone = objclsRefrigProps.P_Dew(refr, Te)    'sat pressure for temp = Te data
+            If Evap = -999 Or Suct_Comp_Zone = -999 Then
+                PerfVals_Vapor1_ = "|0|"
+                Exit Function
+            End If
 
             'sat liquid temp at the cond pressure
             TempPermitted_error = objclsRefrigProps.T_Bubble(refr, Evap)

@@ -996,12 +996,11 @@ RetVoltages:
 			PlRev = "Nominal Performance Values (±" & Accuracy & "%) based on 72 hours run-in.  Subject to change without notice."
 		End If
 		Dim Current As Double
-		' No current is shown when TestedVolts is 0 or the code starts with "42C". This calls the
-		' inner amp factor directly, so the zero-to-one mapping in DetermineAmpFactor does not
-		' apply here. Example: 460 V with a factor of 2 prints "Current @ 230 V".
+		' No current is shown when TestedVolts is 0 or the code starts with "42C". DetermineAmpFactor
+		' maps a factor of 0 to 1. Example: 460 V with a factor of 2 prints "Current @ 230 V".
 		If TestedVolts = 0 Then
 		ElseIf Not Left(UseVoltCode, 3) = "42C" Then
-			Current = Math.Round(TestedVolts / objclsCalculations.DetermineAmpFactor_(TestedVolts, Freq, UseVoltCode, Phase, ProdType), 0)
+			Current = Math.Round(TestedVolts / DetermineAmpFactor(TestedVolts, Freq, UseVoltCode, Phase, ProdType), 0)
 			PlRev = PlRev & "  Current @ " & Current & " V"
 		End If
 		If EnvRestrict = 1 Then
@@ -1090,8 +1089,8 @@ RetVoltages:
 	''' <summary>
 	''' Solves for dew-point evaporating and condensing temperatures from mid-point values and
 	''' returns "evapDew|condDew", each rounded to one decimal. MetricUnits is switched off for the
-	''' whole search so the inner wrappers work in °F. It is switched back only on the success path.
-	''' On an exception the catch returns Nothing and MetricUnits stays False.
+	''' whole search so the inner wrappers work in °F. It is switched back on the success path, and
+	''' by the catch, which returns Nothing on an exception.
 	''' </summary>
 	Public Function CalcDewPtCondEvapTemp(ByVal midPtCondTemp As Double, ByVal midPtEvapTemp As Double, ByVal subcoolingTemp As Double, ByVal blnIsLiq As Boolean) As String
 		Dim strRetCalDewPt As String
@@ -1150,6 +1149,7 @@ RetVoltages:
 			strRetCalDewPt = Math.Round(midPtDewEvapTemp, 1) & "|" & Math.Round(differenceRelBtweenMiddewPt, 1)
 			Return strRetCalDewPt
 		Catch ex As Exception
+			MetricUnits = blnIsMetric
 
 		End Try
 
@@ -1189,8 +1189,8 @@ RetVoltages:
 	''' A direct, non-iterative conversion from dew-point to mid-point values, returning
 	''' "evapMid|condMid". The mid condensing temperature is the average of the dew temperature and
 	''' the bubble point BPT left by LiquidTemp. Values are rounded to one decimal in °F, before
-	''' conversion back. Metric results are therefore not re-rounded. MetricUnits is not restored if
-	''' an exception is caught.
+	''' conversion back. Metric results are therefore not re-rounded. MetricUnits is restored if an
+	''' exception is caught.
 	''' </summary>
 	Public Function CalcMidPtCondEvapTemp(ByVal DewPtCondTemp As Double, ByVal DewPtEvapTemp As Double, ByVal subcoolingTemp As Double, ByVal strRef As String, ByVal blnIsLiq As Boolean) As String
 		Dim strRetCalMidPt As String
@@ -1241,6 +1241,7 @@ RetVoltages:
 			Return strRetCalMidPt
 
 		Catch ex As Exception
+			If blnIsMetric Then MetricUnits = True
 
 		End Try
 

@@ -13,6 +13,8 @@ Public Class PerformanceTests
     Private Const Amp As String = "|5|0|0.05|0|0|0|0|0|0|0|"
     Private Const Flow As String = "|400|6|-1|0|0|0|0|0|0|0|"
     Private Const Env As String = "|1;-40;70;0|2;50;80;0|3;-40;110;1|4;50;140;1|"
+    Private Const MetricEnv As String = "|1;-40;21.1;0|2;10;26.7;0|3;-40;43.3;1|4;10;60;1|"
+    Private Const Sit As String = "|40|0|0|0|0|0|0|0|0|0|"
 
     Private Shared Function Loaded(ByVal refr As String) As clsPerfdll
         Dim perf As New clsPerfdll()
@@ -22,9 +24,10 @@ Public Class PerformanceTests
     End Function
 
     Private Shared Function Point(ByVal perf As clsPerfdll, ByVal te As Double, ByVal tc As Double, ByVal rg As Double, ByVal sc As Double,
-                                  Optional ByVal cc As String = Cap, Optional ByVal restrict As String = "|", Optional ByVal metric As Boolean = False) As String()
-        Dim envelope As String = If(metric, "|1;-40;21.1;0|2;10;26.7;0|3;-40;43.3;1|4;10;60;1|", Env)
-        Return perf.PerfVals(te, tc, "22", rg, sc, "RG", False, "", "TFD", 60, 15, 65, 20, "N", cc, Pwr, Amp, Flow, 460, 3, "D", 0, envelope, restrict,
+                                  Optional ByVal cc As String = Cap, Optional ByVal restrict As String = "|", Optional ByVal metric As Boolean = False,
+                                  Optional ByVal refr As String = "22") As String()
+        Dim envelope As String = If(metric, MetricEnv, Env)
+        Return perf.PerfVals(te, tc, refr, rg, sc, "RG", False, "", "TFD", 60, 15, 65, 20, "N", cc, Pwr, Amp, Flow, 460, 3, "D", 0, envelope, restrict,
                              "Restricted", metric, 20, "watts", "g/s").Split("|"c)
     End Function
 
@@ -44,6 +47,7 @@ Public Class PerformanceTests
         Dim result As String = perf.CalcDischargeTemp("22", 20, 120, 65, 15, 600, 30000, 3000, "Z", "95", "", "ZR")
         Assert.InRange(CDbl(result), expected - 1, expected + 1)
         Assert.InRange(CDbl(result), 150, 250)
+        Assert.Equal(result, perf.CalcDischargeTemp("22", 20, 120, 65, 15, 600, 30000, 3000, "Z", "95", "", "CS10K6E"))
     End Sub
 
     <Fact>
@@ -81,6 +85,12 @@ Public Class PerformanceTests
         Assert.InRange(CDbl(metric(2)), 0.99 * CDbl(imperial(2)) * 0.29307, 1.01 * CDbl(imperial(2)) * 0.29307)
         Assert.InRange(CDbl(metric(5)), 0.99 * CDbl(imperial(5)) * 0.126, 1.01 * CDbl(imperial(5)) * 0.126)
         Assert.Equal(Math.Round(perf.P_Dew_("", 120) * 0.0689474), CDbl(metric(9)))
+        perf.SetRefrigerant("407C")
+        Dim outside() As String = Point(perf, 20, 150, 65, 15, refr:="407C")
+        Dim metricOutside() As String = Point(perf, (20 - 32) / 1.8, (150 - 32) / 1.8, (65 - 32) / 1.8, 15 / 1.8, metric:=True, refr:="407C")
+        Assert.Equal({"2", "2"}, {outside(1), metricOutside(1)})
+        Assert.Equal((CDbl(outside(8)) + 14.7) * 0.0689474, CDbl(metricOutside(8)), 0)
+        Assert.Equal((CDbl(outside(9)) + 14.7) * 0.0689474, CDbl(metricOutside(9)), 0)
     End Sub
 
     <Fact>
@@ -102,6 +112,12 @@ Public Class PerformanceTests
         Assert.InRange(CDbl(r(7)), 105 - 15 - 0.2, 105 - 15 + 0.2)
         Dim capacity As Double = flow * (perf.E_tp(65, ps, "") - perf.Enthalpy_L_("", 90))
         Assert.InRange(CDbl(r(2)), capacity - 100, capacity + 100)
+        perf.SetRefrigerant("407C")
+        Dim outside() As String = perf.PerfValsG(20, 150, "407C", 65, 15, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, 460, 3, "D", 0, Env, "|", "", False, 20).Split("|"c)
+        Dim metric() As String = perf.PerfValsG((20 - 32) / 1.8, (150 - 32) / 1.8, "407C", (65 - 32) / 1.8, 15 / 1.8, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, 460, 3, "D", 0, MetricEnv, "|", "", True, 20, "watts", "g/s").Split("|"c)
+        Assert.Equal({"2", "2"}, {outside(1), metric(1)})
+        Assert.Equal((CDbl(outside(8)) + 14.7) * 0.0689474, CDbl(metric(8)), 0)
+        Assert.Equal((CDbl(outside(9)) + 14.7) * 0.0689474, CDbl(metric(9)), 0)
     End Sub
 
     <Fact>
@@ -115,6 +131,23 @@ Public Class PerformanceTests
         Assert.Equal({"1", "1"}, {vapor(1), vapor1(1)})
         Assert.InRange(CDbl(vapor(2)), capacity - 500, capacity + 500)
         Assert.Equal(vapor(2), vapor1(2))
+    End Sub
+
+    <Fact>
+    Public Sub J11_VaporInjection_FileSuperheatRestrictionAndFailedPressure()
+        Dim perf As clsPerfdll = Loaded("22")
+        Dim rg() As String = perf.PerfVals_Vapor(20, 120, "22", 65, 15, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, Sit, 460, 3, "D", 0, Env, "|", 10, 10, 10, "Const SC", True, "", False, 20).Split("|"c)
+        Dim file() As String = perf.PerfVals_Vapor(20, 120, "22", 0, 0, "Y", False, "", "TFD", 60, 15, 0, 45, "Y", Cap, Pwr, Amp, Flow, Sit, 460, 3, "D", 0, Env, "|", 10, 10, 10, "Const SC", True, "", False, 20).Split("|"c)
+        Assert.Equal(rg(2), file(2))
+        Dim rg1() As String = perf.PerfVals_Vapor1(20, 120, "22", 65, 15, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, Sit, 460, 3, "D", 0, Env, "|", 10, 10, 10, "Const SC", True, "", False, 20).Split("|"c)
+        Dim file1() As String = perf.PerfVals_Vapor1(20, 120, "22", 0, 0, "Y", False, "", "TFD", 60, 15, 0, 45, "Y", Cap, Pwr, Amp, Flow, Sit, 460, 3, "D", 0, Env, "|", 10, 10, 10, "Const SC", True, "", False, 20).Split("|"c)
+        Assert.Equal(rg1(2), file1(2))
+        Dim restricted() As String = perf.PerfVals_Vapor((20 - 32) / 1.8, (120 - 32) / 1.8, "22", (65 - 32) / 1.8, 15 / 1.8, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, Sit, 460, 3, "D", 0, MetricEnv,
+                                                         "|1;10;100;0|2;30;100;0|3;10;125;1|4;30;125;1|", 10 / 1.8, 10 / 1.8, 10 / 1.8, "Const SC", True, "", True, 20 / 1.8, "watts", "g/s").Split("|"c)
+        Assert.Equal("3", restricted(1))
+        Dim wide As String = "|1;-40;70;0|2;50;80;0|3;-40;250;1|4;50;250;1|"
+        Assert.Equal("0", perf.PerfVals_Vapor(20, 210, "22", 65, 15, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, Sit, 460, 3, "D", 0, wide, "|", 10, 10, 10, "Const SC", True, "", False, 20).Split("|"c)(1))
+        Assert.Equal("|0|", perf.PerfVals_Vapor1(20, 210, "22", 65, 15, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, Sit, 460, 3, "D", 0, wide, "|", 10, 10, 10, "Const SC", True, "", False, 20))
     End Sub
 
     <Fact>
@@ -147,6 +180,18 @@ Public Class PerformanceTests
         Dim point20_120() As String = Point(perf, 20, 120, 65, 15)
         Assert.Equal(point20_120.Skip(2).Take(6).ToArray(), row20_120.Skip(2).Take(6).ToArray())
         Assert.Equal("(" & Math.Round(perf.P_Dew_("", 120) - 14.7) & ")", row20_120(10))
+    End Sub
+
+    <Fact>
+    Public Sub J13_RatingTable_CO2BetweenThePressureBandsTakesTheCallersDischargePressure()
+        Dim perf As clsPerfdll = Loaded("744")
+        Dim table As String = perf.RatingTable("|20|", "|90|", "744", 20, 5, "SH", False, "", "TFD", 60, 5, 40, 20, "N", "", "|3000|-20|5|0|0|0|0|0|0|0|", Amp, "|500|8|-0.1|0|0|0|0|0|0|0|", 460, 3, "D", 0,
+                                               "|1;-40;0;0|2;50;10;0|3;-40;140;1|4;50;150;1|", "|", "", "S", False, "", "", "", "", 0, 0, 0, "", False, "TC_744_Discus", 0, "", True, 1200)
+        Assert.StartsWith("|-500;90;C ;P ;A ;M ;E ;% ;False; ;(1185)|20;90;", table)
+        Assert.EndsWith(";(1200)|", table)
+        Dim metric As String = perf.RatingTable("|-6.7|", "|32|", "744", 20 / 1.8, 5 / 1.8, "SH", False, "", "TFD", 60, 5, 40, 20, "N", "", "|3000|-20|5|0|0|0|0|0|0|0|", Amp, "|500|8|-0.1|0|0|0|0|0|0|0|", 460, 3, "D", 0,
+                                                "|1;-40;-17.8;0|2;10;-12.2;0|3;-40;60;1|4;10;65.6;1|", "|", "", "S", True, "watts", "g/s", "", "", 0, 0, 0, "", False, "TC_744_Discus", 0, "", True, 1200)
+        Assert.StartsWith("|-500;32;C ;P ;A ;M ;E ;% ;False; ;(82.7)|", metric)
     End Sub
 
     <Fact>
@@ -225,6 +270,10 @@ Public Class PerformanceTests
         rating.PW0 = 5000
         Assert.Equal(4.1, rating.FNC_CalulateRatingValue(), 4)
         Assert.Equal(4.1, rating.FNC_RoundRatingValue(), 4)
+        Dim fine As New clsCalc_Ratingvalues With {.RoundingMethod = 1, .Testing = True, .TestValue = 12345, .RunTest = clsCalc_Ratingvalues.RunTestConstants.Capacity}
+        Assert.Equal(12350, fine.FNC_CalulateRatingValue())
+        fine.TestValue = 12.34
+        Assert.Equal(12.3, fine.FNC_CalulateRatingValue(), 4)
     End Sub
 
     <Fact>
