@@ -148,10 +148,8 @@ Partial Public Class clsCalculations
                 If UCase(ConstSH) = "Y" Or UCase(ConstSH) = "YES" Then
                     'use superheat from databank
                     RG_File = Te + SH_File
-                    Gr_last_stage = RG_File
-                Else
-                    Gr_last_stage = RG_File
                 End If
+                Gr_last_stage = RG_File
             ElseIf (Defaults = "RG") Then
                 UseMidDew = False
                 Gr_last_stage = RGSH

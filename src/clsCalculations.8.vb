@@ -178,10 +178,8 @@ Partial Public Class clsCalculations
                 SC = SC_File
                 If UCase(ConstSH) = "Y" Or UCase(ConstSH) = "YES" Then
                     RG_File = Te + SH_File
-                    TempTc = RG_File
-                Else
-                    TempTc = RG_File
                 End If
+                TempTc = RG_File
             ElseIf Defaults = "RG" Then
                 blnUseConstSC = False
                 TempTc = RGSH

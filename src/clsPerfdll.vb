@@ -1241,7 +1241,7 @@ RetVoltages:
 			Return strRetCalMidPt
 
 		Catch ex As Exception
-			If blnIsMetric Then MetricUnits = True
+			MetricUnits = blnIsMetric
 
 		End Try
 
