@@ -38,6 +38,13 @@ Public Class PerformanceTests
         Return flow * (perf.E_tp(rg, ps, "") - perf.Enthalpy_L_("", 120 - sc))
     End Function
 
+    ''' <summary>Both points are outside the envelope, and the metric pressures are the imperial ones in bar.</summary>
+    Private Shared Sub SamePressuresOutside(ByVal imperial() As String, ByVal metric() As String)
+        Assert.Equal({"2", "2"}, {imperial(1), metric(1)})
+        Assert.Equal((CDbl(imperial(8)) + 14.7) * 0.0689474, CDbl(metric(8)), 0)
+        Assert.Equal((CDbl(imperial(9)) + 14.7) * 0.0689474, CDbl(metric(9)), 0)
+    End Sub
+
     <Fact>
     Public Sub J7_DischargeTemp_FromTheCompressedState()
         Dim perf As clsPerfdll = Loaded("22")
@@ -88,9 +95,7 @@ Public Class PerformanceTests
         perf.SetRefrigerant("407C")
         Dim outside() As String = Point(perf, 20, 150, 65, 15, refr:="407C")
         Dim metricOutside() As String = Point(perf, (20 - 32) / 1.8, (150 - 32) / 1.8, (65 - 32) / 1.8, 15 / 1.8, metric:=True, refr:="407C")
-        Assert.Equal({"2", "2"}, {outside(1), metricOutside(1)})
-        Assert.Equal((CDbl(outside(8)) + 14.7) * 0.0689474, CDbl(metricOutside(8)), 0)
-        Assert.Equal((CDbl(outside(9)) + 14.7) * 0.0689474, CDbl(metricOutside(9)), 0)
+        SamePressuresOutside(outside, metricOutside)
     End Sub
 
     <Fact>
@@ -115,9 +120,7 @@ Public Class PerformanceTests
         perf.SetRefrigerant("407C")
         Dim outside() As String = perf.PerfValsG(20, 150, "407C", 65, 15, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, 460, 3, "D", 0, Env, "|", "", False, 20).Split("|"c)
         Dim metric() As String = perf.PerfValsG((20 - 32) / 1.8, (150 - 32) / 1.8, "407C", (65 - 32) / 1.8, 15 / 1.8, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, 460, 3, "D", 0, MetricEnv, "|", "", True, 20, "watts", "g/s").Split("|"c)
-        Assert.Equal({"2", "2"}, {outside(1), metric(1)})
-        Assert.Equal((CDbl(outside(8)) + 14.7) * 0.0689474, CDbl(metric(8)), 0)
-        Assert.Equal((CDbl(outside(9)) + 14.7) * 0.0689474, CDbl(metric(9)), 0)
+        SamePressuresOutside(outside, metric)
     End Sub
 
     <Fact>
@@ -125,9 +128,8 @@ Public Class PerformanceTests
         Dim perf As clsPerfdll = Loaded("22")
         Dim ps As Double = perf.P_Dew_("", 20)
         Dim capacity As Double = 400 * (perf.E_tp(65, ps, "") - perf.Enthalpy_L_("", 120 - 15 - 10))
-        Dim sit As String = "|40|0|0|0|0|0|0|0|0|0|"
-        Dim vapor() As String = perf.PerfVals_Vapor(20, 120, "22", 65, 15, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, sit, 460, 3, "D", 0, Env, "|", 10, 10, 10, "Const SC", True, "", False, 20).Split("|"c)
-        Dim vapor1() As String = perf.PerfVals_Vapor1(20, 120, "22", 65, 15, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, sit, 460, 3, "D", 0, Env, "|", 10, 10, 10, "Const SC", True, "", False, 20).Split("|"c)
+        Dim vapor() As String = perf.PerfVals_Vapor(20, 120, "22", 65, 15, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, Sit, 460, 3, "D", 0, Env, "|", 10, 10, 10, "Const SC", True, "", False, 20).Split("|"c)
+        Dim vapor1() As String = perf.PerfVals_Vapor1(20, 120, "22", 65, 15, "RG", False, "", "TFD", 60, 15, 65, 20, "N", Cap, Pwr, Amp, Flow, Sit, 460, 3, "D", 0, Env, "|", 10, 10, 10, "Const SC", True, "", False, 20).Split("|"c)
         Assert.Equal({"1", "1"}, {vapor(1), vapor1(1)})
         Assert.InRange(CDbl(vapor(2)), capacity - 500, capacity + 500)
         Assert.Equal(vapor(2), vapor1(2))
