@@ -910,7 +910,6 @@ Public Class clsCalc_Ratingvalues
         Dim varDNum As Long
         Dim varNum As Double
         Dim varString As String
-        Dim varNum2 As Long
         varDNum = 0
         varString = ""
         varNum = 0

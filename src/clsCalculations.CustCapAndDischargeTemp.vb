@@ -1,4 +1,3 @@
-Imports PerfdllNet.clsTable_Data
 Imports System.Math
 
 Partial Public Class clsCalculations

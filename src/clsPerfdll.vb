@@ -672,7 +672,7 @@ RetVoltages:
 	''' </summary>
 	Public Function LiquidTemp(ByVal CT As Double, ByVal ET As Double, ByVal SC As Double, ByVal Ref As String) As String
 		'This function calculates the temperature of the liquid.
-		Dim TempCT, BPT1, LT, P1, ValueA As Double
+		Dim BPT1, ValueA As Double
 		Dim myLiquidTempFormat As String
 		Try
 			If blnMetricUnits Then
@@ -720,7 +720,7 @@ RetVoltages:
 	''' </summary>
 	Public Function SubCooling(ByVal CT As Double, ByVal ET As Double, ByVal LT As Double, ByVal Ref As String) As String
 		'This function calculates the subcooling.
-		Dim BPT1, P1, SC0 As Double
+		Dim BPT1, SC0 As Double
 		Dim mySubCoolingFormat As String
 		Dim P1Test As Double
 		Try
@@ -1094,7 +1094,7 @@ RetVoltages:
 	''' </summary>
 	Public Function CalcDewPtCondEvapTemp(ByVal midPtCondTemp As Double, ByVal midPtEvapTemp As Double, ByVal subcoolingTemp As Double, ByVal blnIsLiq As Boolean) As String
 		Dim strRetCalDewPt As String
-		Dim dblConvFactor, CondTemp, BPT1, midPtDewEvapTemp, midPtEvapTemp1, dewPtEnthalpy, enthalpy As Double
+		Dim dblConvFactor, CondTemp, midPtDewEvapTemp, enthalpy As Double
 		Dim blnIsMetric As Boolean = MetricUnits
 
 		If MetricUnits = True Then

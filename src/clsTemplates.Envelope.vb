@@ -11,14 +11,12 @@ Partial Public Class clsTemplates
     ''' </summary>
     Public Function outsideEnv_(ByVal Te As Double, ByVal Tc As Double, ByVal EnvRestrictFlag As Single, ByVal EnvString As String) As Single
         'This set of subroutines and functions checks for the saturation temperature min and max
-        'x1, y1, z1 are dummy variables
-        Dim ReturnValue As Single
+        'x1 is a dummy variable
         Dim dummy As String = ""
         ' Holds at most 100 tokens, i.e. 25 points of four tokens; more raises an index error.
         Dim EnvData(0 To 100) As String
         'EnvData(0, 0) = temperature, (0,1) = Low Te, (0,2) = High Te, (0, 3) = abrupt change flag
         Dim x1 As String
-        Dim y1, z1 As Integer
         Dim Tfl As Double
         Dim Tfl1 As Integer
         Dim Tfh As Double
@@ -33,11 +31,8 @@ Partial Public Class clsTemplates
         ReDim Tth(50)
         Dim Abrupt() As Single
         ReDim Abrupt(50)
-        Dim curElement As Integer
         Dim d As Integer
         Dim EnvSize As Integer = 0
-        Dim EnvCalcTemp As Double
-        Dim Temp As Integer
         Dim Te_low As Double
         Dim Te_low1 As Integer
         Dim Te_high As Double

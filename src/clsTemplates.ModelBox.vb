@@ -1,6 +1,5 @@
 Option Explicit On
 
-Imports PerfdllNet.clsTemplates
 Partial Public Class clsTemplates
 
 #Region "Modelbox Sorting Section"
