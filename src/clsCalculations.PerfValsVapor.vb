@@ -18,35 +18,34 @@ Partial Public Class clsCalculations
         'factor by which to multiply compressor table data, based on input voltage
         Dim AmpFactor As Double
         Dim Outputs(0 To 18) As Double
-        Dim coeff(0 To 10) As Double
-        Dim RPM(10) As Double
-        Dim dblArrExpan(0 To 10) As Double
-        Dim dblArrElec(0 To 10) As Double
-        Dim dblArrSuperheat(0 To 10) As Double
-        Dim strTemp As String = ""
+        Dim CapCoeff(0 To 10) As Double
+        Dim PwrCoeff(10) As Double
+        Dim AmpCoeff(0 To 10) As Double
+        Dim MFlowCoeff(0 To 10) As Double
+        Dim SITc_File(0 To 10) As Double
         Dim RestrictionNotes As String
         Dim PerfString_Vapor As String
         Dim _SC As String
         Dim Restrict_Env_Flag As Single
-        Dim UseMidDew As Boolean
+        Dim blnUseConstSC As Boolean
         Dim Pdew As Double
         Dim Pdewc As Double
         Dim TBubc As Double
-        Dim Gr_last_stage As Double
-        Dim ESH_Calc As Double, SC_loop As Double, ESH_loop As Double, SC_Baseline As Double
+        Dim SuctGasTemp As Double
+        Dim InterstageTemp As Double, EconSatTemp As Double, LiqTemp As Double, TempInt As Double
         Dim Enth_SUC_DEW, EntSUC_Actual As Double
-        Dim GrMassFlow_LiqDC10T As Object
-        Dim GrCap8545 As Double
-        Dim MassFlow As Double, MassProp As Double, Ent_Liq As Double, Power_Vapor As Double
-        Dim Ent_LiqBT110 As Double, GrCap_LiqBT110 As Double, GrMassFlow_LiqBT110 As Double, Ent_MixedGas_out As Double, DEG_SH_LiqBT110 As Double
-        Dim P_DewBT110 As Double, Ent_LiqST10 As Double, GrMassFlow_LiqST10 As Double, DegSC_Liq10 As Double, Ent_VaporST10 As Double, Tsh_disch_HE1 As Double, Ent5 As Double, Work_Vapor10 As Double, Work_LiqBT110 As Double, Work_LiqST10 As Double
-        Dim Total_Work As Double, EER_Actual As Double, GrCap_Vapor As Double, PowerRatio As Double
-        Dim NPower_MVIN As Double, Density_MdGas_in As Double, Dischprop As Double, MassFlowLiqDC20T As Double, GrMassFlow_LiqDC20T As Double
-        Dim Tsh_suc As Double, Tsh_s As Double
-        Dim P_disch_in, GrMassFlow_Vapor As Double
-        Dim Pdew8545 As Double, Ent_Vapor8545 As Double, Ent_Liq_Bub10 As Double, EN_SC_temp As Double
-        Dim HE2_Btuh_TgD As Double, HE2KBTU As Double
-        Dim Alt_Btuh_TgD As Double, dblEXPANSION_VALVE_PDROP As Double, P_disch As Double
+        Dim CondLiqTemp As Object
+        Dim Amps2 As Double
+        Dim MassFlow As Double, CorrMassFlow As Double, Ent_Liq As Double, Power_Vapor As Double
+        Dim LiqEnth As Double, GrCap_LiqBT110 As Double, MidHeat As Double, HMid_Liq As Double, MidVapTemp As Double
+        Dim MidVapP As Double, CondLiqEnth As Double, LiqTemp_Bub10 As Double, MidMassFlow As Double, DisEnth As Double, SuctEntropy As Double, Pwr_Econ As Double, Pwr_Mid As Double, Pwr_Main As Double
+        Dim Total_Work As Double, EER_Actual As Double, CapBTUH As Double, PowerRatio As Double
+        Dim Pwr_Base As Double, SuctGasVapVol As Double, RGVapVol As Double, HMid_Vap As Double, Dis_Mid_InT As Double
+        Dim DisTemp As Double, EconVapTemp As Double
+        Dim Psuct_Betw_Stages, EconMassFlow As Double
+        Dim EconVapP As Double, HEcon_Vap As Double, Ent_Liq_Bub10 As Double
+        Dim UsefulCapBTUH As Double, EconHeat As Double
+        Dim Water_GPM As Double, BTUH_DumSH As Double, ProdStart_StatusReturned As Double
 
         RestrictionNotes = "Envelope Restrictions will be shown here."
 
@@ -141,7 +140,7 @@ Partial Public Class clsCalculations
             ' "Y", "RG" or "SH" ends in "|0|".
             If (Defaults = "Y") Then
 
-                UseMidDew = True
+                blnUseConstSC = True
 
                 SC = SC_File
 
@@ -149,10 +148,10 @@ Partial Public Class clsCalculations
                     'use superheat from databank
                     RG_File = Te + SH_File
                 End If
-                Gr_last_stage = RG_File
+                SuctGasTemp = RG_File
             ElseIf (Defaults = "RG") Then
-                UseMidDew = False
-                Gr_last_stage = RGSH
+                blnUseConstSC = False
+                SuctGasTemp = RGSH
                 If UCase(ConstSH) = "Y" Or UCase(ConstSH) = "YES" Then
                     'use superheat from databank
                     'this is for cases where user wants to use a fixed superheat from databank but 
@@ -162,8 +161,8 @@ Partial Public Class clsCalculations
             ElseIf (Defaults = "SH") Then
                 'This procedure picks up the degree's superheat in the experiment product
                 'database 
-                UseMidDew = False
-                Gr_last_stage = Te + RGSH
+                blnUseConstSC = False
+                SuctGasTemp = Te + RGSH
                 If UCase(ConstSH) = "Y" Or UCase(ConstSH) = "YES" Then
                     'use superheat from databank
                     'see comments above (for RG selection)
@@ -185,7 +184,7 @@ Partial Public Class clsCalculations
                 'find the start of each constant
                 If Mid(cc, k, 1) = "|" AndAlso Len(_SC) Then
                     Comma = Comma + 1
-                    coeff(Comma) = CDbl(Right(_SC, Len(_SC) - 1))
+                    CapCoeff(Comma) = CDbl(Right(_SC, Len(_SC) - 1))
                     _SC = ""
                 End If
                 _SC = _SC & Mid(cc, k, 1)
@@ -196,7 +195,7 @@ Partial Public Class clsCalculations
                 'find the start of each constant
                 If Mid(ww, k, 1) = "|" AndAlso Len(_SC) Then
                     Comma = Comma + 1
-                    RPM(Comma) = CDbl(Right(_SC, Len(_SC) - 1))
+                    PwrCoeff(Comma) = CDbl(Right(_SC, Len(_SC) - 1))
                     _SC = ""
                 End If
                 _SC = _SC & Mid(ww, k, 1)
@@ -207,7 +206,7 @@ Partial Public Class clsCalculations
                 'find the start of each constant
                 If Mid(aa, k, 1) = "|" AndAlso Len(_SC) Then
                     Comma = Comma + 1
-                    dblArrExpan(Comma) = CDbl(Right(_SC, Len(_SC) - 1))
+                    AmpCoeff(Comma) = CDbl(Right(_SC, Len(_SC) - 1))
                     _SC = ""
                 End If
                 _SC = _SC & Mid(aa, k, 1)
@@ -218,7 +217,7 @@ Partial Public Class clsCalculations
                 'find the start of each constant
                 If Mid(mm, k, 1) = "|" AndAlso Len(_SC) Then
                     Comma = Comma + 1
-                    dblArrElec(Comma) = CDbl(Right(_SC, Len(_SC) - 1))
+                    MFlowCoeff(Comma) = CDbl(Right(_SC, Len(_SC) - 1))
                     _SC = ""
                 End If
                 _SC = _SC & Mid(mm, k, 1)
@@ -229,7 +228,7 @@ Partial Public Class clsCalculations
                 'find the start of each constant
                 If Mid(SIT_c, k, 1) = "|" AndAlso Len(_SC) Then
                     Comma = Comma + 1
-                    dblArrSuperheat(Comma) = CDbl(Right(_SC, Len(_SC) - 1))
+                    SITc_File(Comma) = CDbl(Right(_SC, Len(_SC) - 1))
                     _SC = ""
                 End If
                 _SC = _SC & Mid(SIT_c, k, 1)
@@ -261,144 +260,140 @@ Partial Public Class clsCalculations
             ' offsets from it, such as TBubc - CondSC and TBubc - 10.
             TBubc = objclsRefrigProps.T_Bubble(refr, Pdewc)
 
-            Power_Vapor = Calc10(Te, Tc, RPM)
+            Power_Vapor = Calc10(Te, Tc, PwrCoeff)
 
-            'calculate capacity, interpolate for appropriate voltages
-            GrCap8545 = Calc10(Te, Tc, dblArrExpan)
+            'calculate current, interpolate for appropriate voltages
+            Amps2 = Calc10(Te, Tc, AmpCoeff)
 
-            MassFlow = Calc10(Te, Tc, dblArrElec)
+            MassFlow = Calc10(Te, Tc, MFlowCoeff)
 
             AmpFactor = DetermineAmpFactor_(TestedVolts, Freq, UseVoltCode, Phase, ProdType)
 
-            ' Only the capacity table value is scaled for voltage; power and mass flow keep their
-            ' table values.
-            GrCap8545 = GrCap8545 * AmpFactor
+            ' Only the current is scaled for voltage; power and mass flow keep their table values.
+            Amps2 = Amps2 * AmpFactor
 
             '''''''make calculations '''''''''''''
 
             'get enthalpies for evaluating capacity
-            Enth_SUC_DEW = objclsRefrigProps.Enthalpy_V(refr, Gr_last_stage, Pdew)
+            Enth_SUC_DEW = objclsRefrigProps.Enthalpy_V(refr, SuctGasTemp, Pdew)
 
             EntSUC_Actual = objclsRefrigProps.Enthalpy_V(refr, RG_File, Pdew)
 
-            GrMassFlow_LiqDC10T = TBubc - CondSC
+            CondLiqTemp = TBubc - CondSC
 
-            Ent_LiqST10 = objclsRefrigProps.Enthalpy_L(refr, GrMassFlow_LiqDC10T)
+            CondLiqEnth = objclsRefrigProps.Enthalpy_L(refr, CondLiqTemp)
 
             'Get a baseline
-            SC_Baseline = Calc10(Te, Tc, dblArrSuperheat)
+            TempInt = Calc10(Te, Tc, SITc_File)
 
             'Calculate Subcooling and other variables if appropriate based on selected rating conditions
             If (cmbAutoSC = "Auto") Then
                 'If the auto subcooling option is selected
-                ESH_Calc = Calc10(Te, Tc, dblArrSuperheat) + (10 - CondSC)
-                ' ESH_Calc is the superheat-coefficient baseline shifted by 10 minus CondSC, so a
+                InterstageTemp = Calc10(Te, Tc, SITc_File) + (10 - CondSC)
+                ' InterstageTemp is the SIT-coefficient value shifted by 10 minus CondSC, so a
                 ' baseline of 40 with CondSC 5 gives 45.
-                ESH_loop = ESH_Calc + TD
+                LiqTemp = InterstageTemp + TD
                 ' In Auto mode SC is derived here instead of taken from input, and this derived
                 ' value is what Outputs(15) reports.
-                SC = TBubc - ESH_loop - CondSC
-                SC_loop = ESH_Calc
+                SC = TBubc - LiqTemp - CondSC
+                EconSatTemp = InterstageTemp
 
             ElseIf (cmbAutoSC = "Const Liq") Then
                 'If the constant liquid line option is selected
-                ESH_Calc = Calc10(Te, Tc, dblArrSuperheat) + (10 - CondSC)
-                SC_loop = SC - TD
-                ESH_loop = SC
+                InterstageTemp = Calc10(Te, Tc, SITc_File) + (10 - CondSC)
+                EconSatTemp = SC - TD
+                LiqTemp = SC
 
             ElseIf (cmbAutoSC = "Const SC") Then
                 'If the constant subcooling option is selected
-                ESH_loop = TBubc - SC - CondSC
-                ESH_Calc = Calc10(Te, Tc, dblArrSuperheat) + (10 - CondSC)
-                SC_loop = ESH_loop - TD
+                LiqTemp = TBubc - SC - CondSC
+                InterstageTemp = Calc10(Te, Tc, SITc_File) + (10 - CondSC)
+                EconSatTemp = LiqTemp - TD
             End If
 
             'Call the calculations.
-            Ent_LiqBT110 = objclsRefrigProps.Enthalpy_L(refr, ESH_loop)
+            LiqEnth = objclsRefrigProps.Enthalpy_L(refr, LiqTemp)
 
-            Dischprop = objclsRefrigProps.Vapor_Vol(refr, RG_File, Pdew)
-            Density_MdGas_in = objclsRefrigProps.Vapor_Vol(refr, Gr_last_stage, Pdew)
+            RGVapVol = objclsRefrigProps.Vapor_Vol(refr, RG_File, Pdew)
+            SuctGasVapVol = objclsRefrigProps.Vapor_Vol(refr, SuctGasTemp, Pdew)
 
             ' Scales the table mass flow by the ratio of vapor volumes at RG_File and
-            ' Gr_last_stage, both at suction dew pressure. Volumes of 1.10 and 1.00 raise the flow
+            ' SuctGasTemp, both at suction dew pressure. Volumes of 1.10 and 1.00 raise the flow
             ' by 10%. Every later capacity and work term uses this corrected flow.
-            MassProp = MassFlow * Dischprop / Density_MdGas_in
-            MassFlow = MassProp
-            GrCap_Vapor = MassFlow * (Enth_SUC_DEW - Ent_LiqBT110)
-            HE2KBTU = MassFlow * (Ent_LiqST10 - Ent_LiqBT110)
-            EN_SC_temp = Ent_LiqST10
-            P_disch_in = objclsRefrigProps.P_Dew(refr, ESH_Calc)
-            Tsh_s = SC_loop + ESH
-            Pdew8545 = objclsRefrigProps.P_Dew(refr, SC_loop)
-            Ent_Vapor8545 = objclsRefrigProps.Enthalpy_V(refr, Tsh_s, Pdew8545)
+            CorrMassFlow = MassFlow * RGVapVol / SuctGasVapVol
+            MassFlow = CorrMassFlow
+            CapBTUH = MassFlow * (Enth_SUC_DEW - LiqEnth)
+            EconHeat = MassFlow * (CondLiqEnth - LiqEnth)
+            Psuct_Betw_Stages = objclsRefrigProps.P_Dew(refr, InterstageTemp)
+            EconVapTemp = EconSatTemp + ESH
+            EconVapP = objclsRefrigProps.P_Dew(refr, EconSatTemp)
+            HEcon_Vap = objclsRefrigProps.Enthalpy_V(refr, EconVapTemp, EconVapP)
 
-            GrMassFlow_Vapor = HE2KBTU / (Ent_Vapor8545 - EN_SC_temp)
+            EconMassFlow = EconHeat / (HEcon_Vap - CondLiqEnth)
 
-            GrMassFlow_LiqST10 = TBubc - 10
-            Ent_Liq_Bub10 = objclsRefrigProps.Enthalpy_L(refr, GrMassFlow_LiqST10)
+            LiqTemp_Bub10 = TBubc - 10
+            Ent_Liq_Bub10 = objclsRefrigProps.Enthalpy_L(refr, LiqTemp_Bub10)
 
-            GrMassFlow_LiqDC20T = SC_Baseline + 10
-            Ent_Liq = objclsRefrigProps.Enthalpy_L(refr, GrMassFlow_LiqDC20T)
+            Dis_Mid_InT = TempInt + 10
+            Ent_Liq = objclsRefrigProps.Enthalpy_L(refr, Dis_Mid_InT)
             GrCap_LiqBT110 = MassFlow * (Enth_SUC_DEW - Ent_Liq)
-            GrMassFlow_LiqBT110 = MassFlow * (Ent_Liq_Bub10 - Ent_Liq)
-            Ent_MixedGas_out = Ent_Liq_Bub10
+            MidHeat = MassFlow * (Ent_Liq_Bub10 - Ent_Liq)
+            HMid_Liq = Ent_Liq_Bub10
 
-            DEG_SH_LiqBT110 = SC_Baseline + 10
-            P_DewBT110 = objclsRefrigProps.P_Dew(refr, SC_Baseline)
-            MassFlowLiqDC20T = objclsRefrigProps.Enthalpy_V(refr, DEG_SH_LiqBT110, P_DewBT110)
+            MidVapTemp = TempInt + 10
+            MidVapP = objclsRefrigProps.P_Dew(refr, TempInt)
+            HMid_Vap = objclsRefrigProps.Enthalpy_V(refr, MidVapTemp, MidVapP)
 
-            DegSC_Liq10 = GrMassFlow_LiqBT110 / (MassFlowLiqDC20T - Ent_MixedGas_out)
+            MidMassFlow = MidHeat / (HMid_Vap - HMid_Liq)
 
             ' The entropy at the suction state, then the temperature at condensing dew pressure
             ' with that same entropy, gives the isentropic discharge state. The two blocks below
             ' repeat this for two other suction states.
-            Ent5 = objclsRefrigProps.Entropy_V(refr, Tsh_s, Pdew8545)
-            Tsh_suc = objclsRefrigProps.T_ps(refr, Pdewc, Ent5)
+            SuctEntropy = objclsRefrigProps.Entropy_V(refr, EconVapTemp, EconVapP)
+            DisTemp = objclsRefrigProps.T_ps(refr, Pdewc, SuctEntropy)
 
-            Ent_VaporST10 = objclsRefrigProps.Enthalpy_V(refr, Tsh_suc, Pdewc)
+            DisEnth = objclsRefrigProps.Enthalpy_V(refr, DisTemp, Pdewc)
             ' 0.29307112 converts Btu/h to watts, so each isentropic work is in the same unit as
             ' the table power it is combined with.
-            Work_Vapor10 = 0.29307112 * GrMassFlow_Vapor * (Ent_VaporST10 - Ent_Vapor8545)
+            Pwr_Econ = 0.29307112 * EconMassFlow * (DisEnth - HEcon_Vap)
 
-            Ent5 = objclsRefrigProps.Entropy_V(refr, DEG_SH_LiqBT110, P_DewBT110)
-            Tsh_suc = objclsRefrigProps.T_ps(refr, Pdewc, Ent5)
+            SuctEntropy = objclsRefrigProps.Entropy_V(refr, MidVapTemp, MidVapP)
+            DisTemp = objclsRefrigProps.T_ps(refr, Pdewc, SuctEntropy)
 
-            Ent_VaporST10 = objclsRefrigProps.Enthalpy_V(refr, Tsh_suc, Pdewc)
-            Work_LiqBT110 = 0.29307112 * DegSC_Liq10 * (Ent_VaporST10 - MassFlowLiqDC20T)
+            DisEnth = objclsRefrigProps.Enthalpy_V(refr, DisTemp, Pdewc)
+            Pwr_Mid = 0.29307112 * MidMassFlow * (DisEnth - HMid_Vap)
 
-            Ent5 = objclsRefrigProps.Entropy_V(refr, Gr_last_stage, Pdew)
-            Tsh_suc = objclsRefrigProps.T_ps(refr, Pdewc, Ent5)
+            SuctEntropy = objclsRefrigProps.Entropy_V(refr, SuctGasTemp, Pdew)
+            DisTemp = objclsRefrigProps.T_ps(refr, Pdewc, SuctEntropy)
 
-            Ent_VaporST10 = objclsRefrigProps.Enthalpy_V(refr, Tsh_suc, Pdewc)
-            Work_LiqST10 = 0.29307112 * MassFlow * (Ent_VaporST10 - Enth_SUC_DEW)
+            DisEnth = objclsRefrigProps.Enthalpy_V(refr, DisTemp, Pdewc)
+            Pwr_Main = 0.29307112 * MassFlow * (DisEnth - Enth_SUC_DEW)
 
-            NPower_MVIN = Power_Vapor - Work_LiqBT110 - Work_LiqST10
+            Pwr_Base = Power_Vapor - Pwr_Mid - Pwr_Main
 
             Total_Work = Power_Vapor
 
-            Power_Vapor = NPower_MVIN + Work_Vapor10 + Work_LiqST10
+            Power_Vapor = Pwr_Base + Pwr_Econ + Pwr_Main
 
             ' Total_Work still holds the unadjusted table power here. A zero table power makes
             ' this Double division give Infinity or NaN instead of raising an exception.
             PowerRatio = Power_Vapor / Total_Work
 
             ' Scales the non-compression part of the table power by PowerRatio and adds the two
-            ' isentropic works back. With table power 1000, Work_LiqBT110 200, Work_LiqST10 300
-            ' and Work_Vapor10 250, NPower_MVIN is 500 and the ratio is 1050/1000 = 1.05. The
+            ' isentropic works back. With table power 1000, Pwr_Mid 200, Pwr_Main 300
+            ' and Pwr_Econ 250, Pwr_Base is 500 and the ratio is 1050/1000 = 1.05. The
             ' result is 500 × 1.05 + 250 + 300 = 1075.
-            Power_Vapor = NPower_MVIN * PowerRatio + Work_Vapor10 + Work_LiqST10
+            Power_Vapor = Pwr_Base * PowerRatio + Pwr_Econ + Pwr_Main
 
-            EER_Actual = GrCap_Vapor / Power_Vapor
+            EER_Actual = CapBTUH / Power_Vapor
 
             ' Capacity counting only UsefulSH of superheat: the suction enthalpy is taken at Te +
             ' UsefulSH instead of at the return gas state.
-            HE2_Btuh_TgD = MassFlow * (objclsRefrigProps.Enthalpy_V(refr, Te + UsefulSH, Pdew) - Ent_LiqBT110)
-
-            Tsh_disch_HE1 = ESH_loop
+            UsefulCapBTUH = MassFlow * (objclsRefrigProps.Enthalpy_V(refr, Te + UsefulSH, Pdew) - LiqEnth)
 
             Outputs(2) = myRound(Power_Vapor, 9, RoundingMethod)
 
-            Outputs(3) = myRound(GrCap8545, 12, RoundingMethod)
+            Outputs(3) = myRound(Amps2, 12, RoundingMethod)
 
             'convert data to metric if necessary
             If UseMetric = True Then
@@ -410,41 +405,41 @@ Partial Public Class clsCalculations
                 Outputs(8) = Math.Round(objclsRefrigProps.Cnvrt(Pdewc, "PSItoBAR"), 0)       'discharge pressure
 
                 'convert back to C for display in output table
-                Outputs(12) = Math.Round(objclsRefrigProps.Cnvrt(ESH_Calc, "FtoC"), 1)
+                Outputs(12) = Math.Round(objclsRefrigProps.Cnvrt(InterstageTemp, "FtoC"), 1)
 
                 ' Any CapUnits other than these two leaves outputs 1, 10, 14 and 16 at 0. The same
                 ' holds for MFUnits and outputs 4 and 9.
                 Select Case LCase(CapUnits)
                     Case "watts"
-                        Outputs(1) = myRound(objclsRefrigProps.Cnvrt(GrCap_Vapor, "BTUHtoW"), 3, RoundingMethod)
-                        Outputs(10) = Math.Round(objclsRefrigProps.Cnvrt(HE2KBTU, "BTUHtoW"), 0)
-                        Outputs(16) = myRound(objclsRefrigProps.Cnvrt(HE2_Btuh_TgD, "BTUHtoW"), 3, RoundingMethod)
-                        Outputs(14) = Math.Round(objclsRefrigProps.Cnvrt(dblEXPANSION_VALVE_PDROP, "BTUHtoW"), 0)
+                        Outputs(1) = myRound(objclsRefrigProps.Cnvrt(CapBTUH, "BTUHtoW"), 3, RoundingMethod)
+                        Outputs(10) = Math.Round(objclsRefrigProps.Cnvrt(EconHeat, "BTUHtoW"), 0)
+                        Outputs(16) = myRound(objclsRefrigProps.Cnvrt(UsefulCapBTUH, "BTUHtoW"), 3, RoundingMethod)
+                        Outputs(14) = Math.Round(objclsRefrigProps.Cnvrt(BTUH_DumSH, "BTUHtoW"), 0)
                     Case "kcal/hr"
-                        Outputs(1) = myRound(objclsRefrigProps.Cnvrt(GrCap_Vapor, "BTUHtokCalh"), 2, RoundingMethod)
-                        Outputs(10) = Math.Round(objclsRefrigProps.Cnvrt(HE2KBTU, "BTUHtokCalh"), 0)
-                        Outputs(16) = myRound(objclsRefrigProps.Cnvrt(HE2_Btuh_TgD, "BTUHtokCalh"), 2, RoundingMethod)
-                        Outputs(14) = Math.Round(objclsRefrigProps.Cnvrt(dblEXPANSION_VALVE_PDROP, "BTUHtokCalh"), 0)
+                        Outputs(1) = myRound(objclsRefrigProps.Cnvrt(CapBTUH, "BTUHtokCalh"), 2, RoundingMethod)
+                        Outputs(10) = Math.Round(objclsRefrigProps.Cnvrt(EconHeat, "BTUHtokCalh"), 0)
+                        Outputs(16) = myRound(objclsRefrigProps.Cnvrt(UsefulCapBTUH, "BTUHtokCalh"), 2, RoundingMethod)
+                        Outputs(14) = Math.Round(objclsRefrigProps.Cnvrt(BTUH_DumSH, "BTUHtokCalh"), 0)
                 End Select
 
                 Select Case LCase(MFUnits)
                     Case "g/s"
                         Outputs(4) = myRound(objclsRefrigProps.Cnvrt(MassFlow, "LBHtoGS"), 6, RoundingMethod)
-                        Outputs(9) = Math.Round(objclsRefrigProps.Cnvrt(GrMassFlow_Vapor, "LBHtoGS"), 1)
+                        Outputs(9) = Math.Round(objclsRefrigProps.Cnvrt(EconMassFlow, "LBHtoGS"), 1)
                     Case "kg/hr"
                         Outputs(4) = myRound(objclsRefrigProps.Cnvrt(MassFlow, "LBStoKGH"), 7, RoundingMethod)
-                        Outputs(9) = Math.Round(objclsRefrigProps.Cnvrt(GrMassFlow_Vapor, "LBStoKGH"), 1)
+                        Outputs(9) = Math.Round(objclsRefrigProps.Cnvrt(EconMassFlow, "LBStoKGH"), 1)
                 End Select
 
                 Outputs(5) = myRound(objclsRefrigProps.Cnvrt(EER_Actual, "EERtoCOP"), 4, RoundingMethod)
 
-                Outputs(6) = Math.Round(objclsRefrigProps.Cnvrt(Tsh_disch_HE1, "FtoC"), 1)
+                Outputs(6) = Math.Round(objclsRefrigProps.Cnvrt(LiqTemp, "FtoC"), 1)
 
                 If (chkEconomizer = True) Then
-                    Outputs(11) = Math.Round(objclsRefrigProps.Cnvrt(P_disch_in, "PSItoBAR"), 1)            'discharge pressure at base conditions
-                    Outputs(18) = Math.Round(objclsRefrigProps.Cnvrt(Pdew8545, "PSItoBAR"), 1)         'suction pressure at base conditions
+                    Outputs(11) = Math.Round(objclsRefrigProps.Cnvrt(Psuct_Betw_Stages, "PSItoBAR"), 1)            'discharge pressure at base conditions
+                    Outputs(18) = Math.Round(objclsRefrigProps.Cnvrt(EconVapP, "PSItoBAR"), 1)         'suction pressure at base conditions
                 End If
-                Outputs(13) = Math.Round(objclsRefrigProps.Cnvrt(Alt_Btuh_TgD, "GPMtoM3H"), 2)
+                Outputs(13) = Math.Round(objclsRefrigProps.Cnvrt(Water_GPM, "GPMtoM3H"), 2)
 
                 If (cmbAutoSC = "Const Liq") Then
                     Outputs(15) = Math.Round(objclsRefrigProps.Cnvrt(SC, "FtoC"), 1)
@@ -454,24 +449,24 @@ Partial Public Class clsCalculations
                     Outputs(15) = Math.Round((SC * 5 / 9), 1)
                 End If
 
-                Outputs(17) = Math.Round(objclsRefrigProps.Cnvrt(SC_loop, "FtoC"), 1)
+                Outputs(17) = Math.Round(objclsRefrigProps.Cnvrt(EconSatTemp, "FtoC"), 1)
             Else
                 ' Keeps status 3 from the restricted-envelope check.
                 If Outputs(0) <> 3 Then
                     Outputs(0) = 1
                 End If
-                Outputs(1) = myRound(GrCap_Vapor, 1, RoundingMethod)
+                Outputs(1) = myRound(CapBTUH, 1, RoundingMethod)
 
                 Outputs(4) = myRound(MassFlow, 8, RoundingMethod)
 
                 Outputs(5) = myRound(EER_Actual, 5, RoundingMethod)
-                Outputs(6) = Math.Round(Tsh_disch_HE1, 1)
+                Outputs(6) = Math.Round(LiqTemp, 1)
 
                 ' ProdType "B" reports this flow as a whole number.
                 If ProdType = "B" Then
-                    Outputs(9) = Math.Round(GrMassFlow_Vapor, 0)
+                    Outputs(9) = Math.Round(EconMassFlow, 0)
                 Else
-                    Outputs(9) = Math.Round(GrMassFlow_Vapor, 1)
+                    Outputs(9) = Math.Round(EconMassFlow, 1)
                 End If
 
                 'convert pressures to psig for display in output table
@@ -483,19 +478,19 @@ Partial Public Class clsCalculations
 
                 Outputs(8) = Math.Round(Pdewc - 14.7, 0)       'discharge pressure
 
-                Outputs(10) = Math.Round(HE2KBTU, 0)
-                Outputs(11) = Math.Round(P_disch_in - 14.7, 1)
-                Outputs(12) = Math.Round(ESH_Calc, 1)
-                Outputs(13) = Math.Round(Alt_Btuh_TgD, 2)
-                Outputs(14) = Math.Round(dblEXPANSION_VALVE_PDROP, 0)
+                Outputs(10) = Math.Round(EconHeat, 0)
+                Outputs(11) = Math.Round(Psuct_Betw_Stages - 14.7, 1)
+                Outputs(12) = Math.Round(InterstageTemp, 1)
+                Outputs(13) = Math.Round(Water_GPM, 2)
+                Outputs(14) = Math.Round(BTUH_DumSH, 0)
                 Outputs(15) = Math.Round(SC, 1)
-                Outputs(16) = myRound(HE2_Btuh_TgD, 1, RoundingMethod)
-                Outputs(18) = Math.Round(Pdew8545 - 14.7, 1)
-                Outputs(17) = Math.Round(SC_loop, 1)
+                Outputs(16) = myRound(UsefulCapBTUH, 1, RoundingMethod)
+                Outputs(18) = Math.Round(EconVapP - 14.7, 1)
+                Outputs(17) = Math.Round(EconSatTemp, 1)
 
             End If
 
-            If P_disch = -61 Then     'too much HP
+            If ProdStart_StatusReturned = -61 Then     'too much HP
                 RestrictionNotes = "Allowed Power Input Exceeded"
             End If
         End If

@@ -33,22 +33,22 @@ Partial Public Class clsCalculations
         'June 7, 2006
         'use refrig. props to calc required values. Zone Corrections must be added to results once this procedure is called
 
-        Dim TempTc As Double
-        Dim Hf_tp2 As Double
-        Dim Hf_Dis_tp2 As Double
+        Dim SuctGasTemp As Double
+        Dim EconSatTemp As Double
+        Dim LiqTemp As Double
         Dim HSuct_Comp_Zone As Double
         Dim HDis_Comp_Zone As Double
         Dim Water_GPM As Double
         Dim BTUH_DumSH As Double
         Dim ProdStart_StatusReturned As Double
-        Dim Evap As Double
-        Dim Suct_Comp_Zone As Double
+        Dim Pdewc As Double
+        Dim Pdew As Double
         Dim AmpFactor As Double
-        Dim TempPermitted_error As Double
+        Dim TBubc As Double
         Dim Pwr2 As Double, TempPwr2 As Double, PwrRatio As Double
         Dim Pwr_Base As Double, Pwr_Econ As Double, Pwr_Mid As Double, Pwr_Main As Double
         Dim Amps2 As Double
-        Dim Fix_RGV_tp2 As Double, Fix_RGV_Corr1 As Double
+        Dim MassFlow As Double, CorrMassFlow As Double
         Dim RGV_Comp_Zone As Double, RGV_tp2 As Double
         Dim h_in_evap As Double, h_in_cond As Double, h_in_cond_zone As Double
         Dim h_out_evap As Double, h_out_evap_zone As Double, h_out_cond As Double
@@ -66,79 +66,79 @@ Partial Public Class clsCalculations
         Dim DisTemp As Double
         Dim Comp_Eff As Double
         Dim TempInt As Double, TempO As Double
-        Dim Zerr() As Double
-        Dim WWCorr_file() As Double
-        Dim altitude_File() As Double
-        Dim permitted_error_File() As Double
+        Dim CapCoeff() As Double
+        Dim PwrCoeff() As Double
+        Dim AmpCoeff() As Double
+        Dim MFlowCoeff() As Double
         Dim SITc_File() As Double
         Dim strArray() As String
         Dim strCalcsString As String
         Dim strDisTemp As String
-        Dim EnvRestrictString As String
-        Dim envRestrictionNotes As Single
+        Dim RestrictionNotes As String
+        Dim Restrict_Env_Flag As Single
         Dim blnUseConstSC As Boolean
 
         Dim l As Integer
 
-        Dim MaxCorrs(19) As Double
-        ReDim Zerr(10)
-        ReDim WWCorr_file(10)
-        ReDim altitude_File(10)
-        ReDim permitted_error_File(10)
+        Dim Outputs(19) As Double
+        ReDim CapCoeff(10)
+        ReDim PwrCoeff(10)
+        ReDim AmpCoeff(10)
+        ReDim MFlowCoeff(10)
         ReDim SITc_File(10)
 
         strCalcsString = ""
-        EnvRestrictString = "Envelope Restrictions will be shown here." '2-13-06 new logic for these 
+        RestrictionNotes = "Envelope Restrictions will be shown here." '2-13-06 new logic for these 
 
         ' An empty string or a lone "|" means no restricted envelope.
         If RestrictEnvString = "|" Or RestrictEnvString = "" Then
             '2-13-06 Similar to Perfvals filter. 
-            envRestrictionNotes = 0
+            Restrict_Env_Flag = 0
         Else
-            envRestrictionNotes = 1
+            Restrict_Env_Flag = 1
         End If
 
         ' Te and Tc are passed before any unit conversion, so in metric mode the envelope check
         ' sees Celsius values. blnForceCalc set to True runs the full calculation even outside the
         ' envelope.
-        If objclsTemplates.outsideEnv_(Te, Tc, envRestrictionNotes, EnvString) = 1 And blnForceCalc = False Then
+        If objclsTemplates.outsideEnv_(Te, Tc, Restrict_Env_Flag, EnvString) = 1 And blnForceCalc = False Then
 
-            MaxCorrs(0) = 2
-            EnvRestrictString = "Evap: " & Te & "  Cond: " & Tc & " is outside compressor operating limits."
+            Outputs(0) = 2
+            RestrictionNotes = "Evap: " & Te & "  Cond: " & Tc & " is outside compressor operating limits."
 
             'Now that we have the evap & cond satuaration temperatures, lets use this to calc the suct press 
 
             If UseMetric = True Then
-                ' Evap holds the saturation pressure at Tc (condensing side) and Suct_Comp_Zone
+                ' Pdewc holds the saturation pressure at Tc (condensing side) and Pdew
                 ' the pressure at Te. The converted temperatures are only passed here, never
                 ' stored back into Te and Tc.
-                Evap = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt(Tc, "CtoF"))
-                Suct_Comp_Zone = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt(Te, "CtoF"))
+                Pdewc = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt(Tc, "CtoF"))
+                Pdew = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt(Te, "CtoF"))
             Else
-                Evap = objclsRefrigProps.P_Dew(refr, Tc)
-                Suct_Comp_Zone = objclsRefrigProps.P_Dew(refr, Te)
+                Pdewc = objclsRefrigProps.P_Dew(refr, Tc)
+                Pdew = objclsRefrigProps.P_Dew(refr, Te)
             End If
 
             ' -999 is the failure value from P_Dew. Any further calculation would produce
             ' meaningless pressures.
-            If Evap = -999 Or Suct_Comp_Zone = -999 Then
+            If Pdewc = -999 Or Pdew = -999 Then
                 PerfVals_Vapor1_ = "|0|"
                 Exit Function
             End If
 
             'Convert Suction to G by subtracting 14.7
             If UseMetric = True Then
-                MaxCorrs(7) = Format(Round(objclsRefrigProps.Cnvrt(Suct_Comp_Zone, "PSItoBAR"), 1), "###.0") 'convert the suct press to bars
-                MaxCorrs(8) = Round(objclsRefrigProps.Cnvrt(Evap, "PSItoBAR"), 0) 'convert the cond press to bars
+                Outputs(7) = Format(Round(objclsRefrigProps.Cnvrt(Pdew, "PSItoBAR"), 1), "###.0") 'convert the suct press to bars
+                Outputs(8) = Round(objclsRefrigProps.Cnvrt(Pdewc, "PSItoBAR"), 0) 'convert the cond press to bars
             Else
                 ' Gauge pressure uses a 14.7 psi offset. Below 10 psig one decimal is kept (8.34
                 ' gives 8.3), otherwise whole numbers (35.6 gives 36).
-                If (Suct_Comp_Zone - 14.7) < 10 Then
-                    MaxCorrs(7) = Round(Suct_Comp_Zone - 14.7, 1)
+                If (Pdew - 14.7) < 10 Then
+                    Outputs(7) = Round(Pdew - 14.7, 1)
                 Else
-                    MaxCorrs(7) = Round(Suct_Comp_Zone - 14.7, 0)
+                    Outputs(7) = Round(Pdew - 14.7, 0)
                 End If
-                MaxCorrs(8) = Round(Evap - 14.7, 0)
+                Outputs(8) = Round(Pdewc - 14.7, 0)
             End If
         Else
 
@@ -169,7 +169,7 @@ Partial Public Class clsCalculations
 
             End If
 
-            ' Defaults selects where the suction gas temperature TempTc comes from. "Y" also
+            ' Defaults selects where the suction gas temperature SuctGasTemp comes from. "Y" also
             ' forces the file subcooling. When ConstSH is Y or YES, RG_File is replaced by Te +
             ' SH_File.
             If Defaults = "Y" Then
@@ -179,10 +179,10 @@ Partial Public Class clsCalculations
                 If UCase(ConstSH) = "Y" Or UCase(ConstSH) = "YES" Then
                     RG_File = Te + SH_File
                 End If
-                TempTc = RG_File
+                SuctGasTemp = RG_File
             ElseIf Defaults = "RG" Then
                 blnUseConstSC = False
-                TempTc = RGSH
+                SuctGasTemp = RGSH
                 If UCase(ConstSH) = "Y" Or UCase(ConstSH) = "YES" Then
                     RG_File = Te + SH_File
                 End If
@@ -191,7 +191,7 @@ Partial Public Class clsCalculations
                 blnUseConstSC = False
                 ' SH mode treats RGSH as superheat. Example: Te 20 and RGSH 20 give a suction gas
                 ' temperature of 40 F.
-                TempTc = Te + RGSH
+                SuctGasTemp = Te + RGSH
                 If UCase(ConstSH) = "Y" Or UCase(ConstSH) = "YES" Then
                     RG_File = Te + SH_File
                 End If
@@ -207,25 +207,25 @@ Partial Public Class clsCalculations
             ' which this loop skips. "|1|2|3|" fills entries 0 to 2 with 1, 2, 3. The arrays hold
             ' 11 entries. A non-numeric entry fails the implicit Double conversion.
             For l = 1 To strArray.Length - 2
-                Zerr(l - 1) = strArray(l)
+                CapCoeff(l - 1) = strArray(l)
             Next
 
             strArray = ww.Split("|"c)
 
             For l = 1 To strArray.Length - 2
-                WWCorr_file(l - 1) = strArray(l)
+                PwrCoeff(l - 1) = strArray(l)
             Next
 
             strArray = aa.Split("|"c)
 
             For l = 1 To strArray.Length - 2
-                altitude_File(l - 1) = strArray(l)
+                AmpCoeff(l - 1) = strArray(l)
             Next
 
             strArray = mm.Split("|"c)
 
             For l = 1 To strArray.Length - 2
-                permitted_error_File(l - 1) = strArray(l)
+                MFlowCoeff(l - 1) = strArray(l)
             Next
 
             strArray = SIT_c.Split("|"c)
@@ -235,33 +235,33 @@ Partial Public Class clsCalculations
             Next
 
             'Created 3-14-05 -- check the data against the restricted envelope for the compressor box
-            If envRestrictionNotes = 1 Then
-                If objclsTemplates.outsideEnv_(Te, Tc, envRestrictionNotes, RestrictEnvString) = 0 Then
-                    EnvRestrictString = EnvelopeRestrictionNotes
-                    EnvRestrictString = "Envelope Restrictions will be shown here."
+            If Restrict_Env_Flag = 1 Then
+                If objclsTemplates.outsideEnv_(Te, Tc, Restrict_Env_Flag, RestrictEnvString) = 0 Then
+                    RestrictionNotes = EnvelopeRestrictionNotes
+                    RestrictionNotes = "Envelope Restrictions will be shown here."
                     ' Status 3 survives the later reset to 1.
-                    MaxCorrs(0) = 3
+                    Outputs(0) = 3
                 Else
-                    EnvRestrictString = "Envelope Restrictions will be shown here."
+                    RestrictionNotes = "Envelope Restrictions will be shown here."
                 End If
 
             End If
 
             'Now that we have the evap & cond satuaration temperatures, lets use this to calc the suct press 
 
-            Evap = objclsRefrigProps.P_Dew(refr, Tc)          'sat pressure for temp = Tc data
-            Suct_Comp_Zone = objclsRefrigProps.P_Dew(refr, Te)    'sat pressure for temp = Te data
-            If Evap = -999 Or Suct_Comp_Zone = -999 Then
+            Pdewc = objclsRefrigProps.P_Dew(refr, Tc)          'sat pressure for temp = Tc data
+            Pdew = objclsRefrigProps.P_Dew(refr, Te)    'sat pressure for temp = Te data
+            If Pdewc = -999 Or Pdew = -999 Then
                 PerfVals_Vapor1_ = "|0|"
                 Exit Function
             End If
 
             'sat liquid temp at the cond pressure
-            TempPermitted_error = objclsRefrigProps.T_Bubble(refr, Evap)
+            TBubc = objclsRefrigProps.T_Bubble(refr, Pdewc)
 
-            Pwr2 = Calc10(Te, Tc, WWCorr_file) ' all ww corrs 
-            Amps2 = Calc10(Te, Tc, altitude_File) ' all aa corrs
-            Fix_RGV_tp2 = Calc10(Te, Tc, permitted_error_File) 'all mm corrs
+            Pwr2 = Calc10(Te, Tc, PwrCoeff) ' all ww corrs 
+            Amps2 = Calc10(Te, Tc, AmpCoeff) ' all aa corrs
+            MassFlow = Calc10(Te, Tc, MFlowCoeff) 'all mm corrs
 
             AmpFactor = DetermineAmpFactor_(TestedVolts, Freq, UseVoltCode, Phase, ProdType) 'figure the correct amp factor
 
@@ -270,10 +270,10 @@ Partial Public Class clsCalculations
 
             'Correct for Superheat change
 
-            h_out_evap = objclsRefrigProps.Enthalpy_V(refr, TempTc, Suct_Comp_Zone) 'h2
-            h_out_evap_zone = objclsRefrigProps.Enthalpy_V(refr, RG_File, Suct_Comp_Zone) 'h2 (changed RGT b/c RGT does NOT change from comp box to evap box)
+            h_out_evap = objclsRefrigProps.Enthalpy_V(refr, SuctGasTemp, Pdew) 'h2
+            h_out_evap_zone = objclsRefrigProps.Enthalpy_V(refr, RG_File, Pdew) 'h2 (changed RGT b/c RGT does NOT change from comp box to evap box)
 
-            SC_Zone = TempPermitted_error - CondSC
+            SC_Zone = TBubc - CondSC
             h_in_evap = objclsRefrigProps.Enthalpy_L(refr, SC_Zone) 'h4
 
             'Liquid Temp leaving condenser coil. From Look-up Table & Factored Data
@@ -291,58 +291,58 @@ Partial Public Class clsCalculations
             ' the liquid temperature. In Const SC, it is the subcooling below bubble temperature
             ' less CondSC.
             If cmbAutoSC = "Auto" Then
-                Hf_Dis_tp2 = TempO + TD
-                SC = TempPermitted_error - Hf_Dis_tp2 - CondSC
-                Hf_tp2 = TempO
+                LiqTemp = TempO + TD
+                SC = TBubc - LiqTemp - CondSC
+                EconSatTemp = TempO
             ElseIf cmbAutoSC = "Const Liq" Then
-                Hf_tp2 = SC - TD
-                Hf_Dis_tp2 = SC
+                EconSatTemp = SC - TD
+                LiqTemp = SC
             ElseIf cmbAutoSC = "Const SC" Then
-                Hf_Dis_tp2 = TempPermitted_error - SC - CondSC
-                Hf_tp2 = Hf_Dis_tp2 - TD
+                LiqTemp = TBubc - SC - CondSC
+                EconSatTemp = LiqTemp - TD
             End If
 
-            h_in_cond_zone = objclsRefrigProps.Enthalpy_L(refr, Hf_Dis_tp2)      ' h7
-            RGV_Comp_Zone = objclsRefrigProps.Vapor_Vol(refr, RG_File, Suct_Comp_Zone)     'Rated Gas - tp 1
-            RGV_tp2 = objclsRefrigProps.Vapor_Vol(refr, TempTc, Suct_Comp_Zone) 'Rated Gas - tp 2
+            h_in_cond_zone = objclsRefrigProps.Enthalpy_L(refr, LiqTemp)      ' h7
+            RGV_Comp_Zone = objclsRefrigProps.Vapor_Vol(refr, RG_File, Pdew)     'Rated Gas - tp 1
+            RGV_tp2 = objclsRefrigProps.Vapor_Vol(refr, SuctGasTemp, Pdew) 'Rated Gas - tp 2
 
             'Correct Flow for Rated Gas Change
-            Fix_RGV_Corr1 = Fix_RGV_tp2 * RGV_Comp_Zone / RGV_tp2
-            ' From here Fix_RGV_tp2 is the mass flow corrected by the specific volume ratio, and
+            CorrMassFlow = MassFlow * RGV_Comp_Zone / RGV_tp2
+            ' From here MassFlow is the mass flow corrected by the specific volume ratio, and
             ' every later capacity and power term uses it. Example: 500 lb/h with volumes 1.0 and
             ' 1.1 gives 454.5.
-            Fix_RGV_tp2 = Fix_RGV_Corr1
+            MassFlow = CorrMassFlow
 
             'Make the calculated "Capacity" change based on rated gas = zone leaving gas temp
-            BTUH_Evap_Zone = Fix_RGV_tp2 * (h_out_evap - h_in_cond_zone)
+            BTUH_Evap_Zone = MassFlow * (h_out_evap - h_in_cond_zone)
             ' Models starting with "zw", in any case, take capacity directly from the cc
             ' coefficients. That value is scaled by the same volume ratio and replaces the
             ' enthalpy-based value.
             If Model.ToLower().StartsWith("zw") Then
-                BTUH_Evap_Zone = Calc10(Te, Tc, Zerr)
+                BTUH_Evap_Zone = Calc10(Te, Tc, CapCoeff)
                 BTUH_Evap_Zone *= RGV_Comp_Zone / RGV_tp2
             End If
 
-            Heat_Cond_Zone_t1 = Fix_RGV_tp2 * (h_in_evap - h_in_cond_zone)
+            Heat_Cond_Zone_t1 = MassFlow * (h_in_evap - h_in_cond_zone)
 
             AssumSC = h_in_evap
 
             Psuct_Betw_Stages = objclsRefrigProps.P_Dew(refr, TempO)
-            EconVapTemp = Hf_tp2 + ESH
-            EconVapP = objclsRefrigProps.P_Dew(refr, Hf_tp2)
+            EconVapTemp = EconSatTemp + ESH
+            EconVapP = objclsRefrigProps.P_Dew(refr, EconSatTemp)
             HEcon_Vap = objclsRefrigProps.Enthalpy_V(refr, EconVapTemp, EconVapP)
             ' The economizer flow is the heat taken from the liquid divided by the enthalpy rise
             ' of the economizer vapour. Equal enthalpies give an infinite or NaN result rather
             ' than an exception.
             EconMassFlow = Heat_Cond_Zone_t1 / (HEcon_Vap - AssumSC)
 
-            SC_ZoneAuto = TempPermitted_error - CondSC
+            SC_ZoneAuto = TBubc - CondSC
             h_out_cond = objclsRefrigProps.Enthalpy_L(refr, SC_ZoneAuto)
             Dis_Mid_InT = TempInt + TD
             h_in_cond = objclsRefrigProps.Enthalpy_L(refr, Dis_Mid_InT)
 
-            BTUH_T1_Cond = Fix_RGV_tp2 * (h_out_evap - h_in_cond)
-            Heat_Cond_Zone_t2 = Fix_RGV_tp2 * (h_out_cond - h_in_cond)
+            BTUH_T1_Cond = MassFlow * (h_out_evap - h_in_cond)
+            Heat_Cond_Zone_t2 = MassFlow * (h_out_cond - h_in_cond)
 
             HMid_Liq = h_out_cond
             MidVapTemp = TempInt + TD
@@ -352,21 +352,21 @@ Partial Public Class clsCalculations
 
             'isentropic compression to the cond pressure for each flow
             SuctEntropy = objclsRefrigProps.Entropy_V(refr, EconVapTemp, EconVapP)
-            DisTemp = objclsRefrigProps.T_ps(refr, Evap, SuctEntropy)
-            HDis_Comp_Zone = objclsRefrigProps.Enthalpy_V(refr, DisTemp, Evap)
+            DisTemp = objclsRefrigProps.T_ps(refr, Pdewc, SuctEntropy)
+            HDis_Comp_Zone = objclsRefrigProps.Enthalpy_V(refr, DisTemp, Pdewc)
             ' 0.29307112 converts BTU/h to watts. Each stage power is its mass flow times the
             ' isentropic enthalpy rise up to condensing pressure.
             Pwr_Econ = 0.29307112 * EconMassFlow * (HDis_Comp_Zone - HEcon_Vap)
 
             SuctEntropy = objclsRefrigProps.Entropy_V(refr, MidVapTemp, MidVapP)
-            DisTemp = objclsRefrigProps.T_ps(refr, Evap, SuctEntropy)
-            HDis_Comp_Zone = objclsRefrigProps.Enthalpy_V(refr, DisTemp, Evap)
+            DisTemp = objclsRefrigProps.T_ps(refr, Pdewc, SuctEntropy)
+            HDis_Comp_Zone = objclsRefrigProps.Enthalpy_V(refr, DisTemp, Pdewc)
             Pwr_Mid = 0.29307112 * MidMassFlow * (HDis_Comp_Zone - HMid_Vap)
 
-            SuctEntropy = objclsRefrigProps.Entropy_V(refr, TempTc, Suct_Comp_Zone)
-            DisTemp = objclsRefrigProps.T_ps(refr, Evap, SuctEntropy)
-            HDis_Comp_Zone = objclsRefrigProps.Enthalpy_V(refr, DisTemp, Evap)
-            Pwr_Main = 0.29307112 * Fix_RGV_tp2 * (HDis_Comp_Zone - h_out_evap)
+            SuctEntropy = objclsRefrigProps.Entropy_V(refr, SuctGasTemp, Pdew)
+            DisTemp = objclsRefrigProps.T_ps(refr, Pdewc, SuctEntropy)
+            HDis_Comp_Zone = objclsRefrigProps.Enthalpy_V(refr, DisTemp, Pdewc)
+            Pwr_Main = 0.29307112 * MassFlow * (HDis_Comp_Zone - h_out_evap)
 
             ' Power is rebalanced so the economizer stage replaces the mid stage: the base part is
             ' what remains of the coefficient power after the mid and main stages. That base is
@@ -382,26 +382,26 @@ Partial Public Class clsCalculations
             '''' EER Calc 
             EER_Calc = BTUH_Evap_Zone / Pwr2
 
-            BTUH_Suct_Zone_Dis = Fix_RGV_tp2 * (objclsRefrigProps.Enthalpy_V(refr, Te + UsefulSH, Suct_Comp_Zone) - h_in_cond_zone)
+            BTUH_Suct_Zone_Dis = MassFlow * (objclsRefrigProps.Enthalpy_V(refr, Te + UsefulSH, Pdew) - h_in_cond_zone)
 
-            Comp_Eff = Hf_Dis_tp2
+            Comp_Eff = LiqTemp
             ' For 704A this block is skipped. HDis_Comp_Zone then keeps the main-stage value
             ' computed above.
             If refr <> "704A" Then
                 If Not blnUseConstSC Then
-                    SuctEntropy = objclsRefrigProps.Entropy_V(refr, TempTc, Suct_Comp_Zone)
-                    DisTemp = objclsRefrigProps.T_ps(refr, Evap, SuctEntropy)
-                    HDis_Comp_Zone = objclsRefrigProps.Enthalpy_V(refr, DisTemp, Evap)
-                    HSuct_Comp_Zone = objclsRefrigProps.Enthalpy_V(refr, TempTc, Suct_Comp_Zone)
+                    SuctEntropy = objclsRefrigProps.Entropy_V(refr, SuctGasTemp, Pdew)
+                    DisTemp = objclsRefrigProps.T_ps(refr, Pdewc, SuctEntropy)
+                    HDis_Comp_Zone = objclsRefrigProps.Enthalpy_V(refr, DisTemp, Pdewc)
+                    HSuct_Comp_Zone = objclsRefrigProps.Enthalpy_V(refr, SuctGasTemp, Pdew)
                 Else
-                    SuctEntropy = objclsRefrigProps.Entropy_V(refr, RG_File, Suct_Comp_Zone)
-                    DisTemp = objclsRefrigProps.T_ps(refr, Evap, SuctEntropy)
-                    HDis_Comp_Zone = objclsRefrigProps.Enthalpy_V(refr, DisTemp, Evap)
-                    HSuct_Comp_Zone = objclsRefrigProps.Enthalpy_V(refr, RG_File, Suct_Comp_Zone)
+                    SuctEntropy = objclsRefrigProps.Entropy_V(refr, RG_File, Pdew)
+                    DisTemp = objclsRefrigProps.T_ps(refr, Pdewc, SuctEntropy)
+                    HDis_Comp_Zone = objclsRefrigProps.Enthalpy_V(refr, DisTemp, Pdewc)
+                    HSuct_Comp_Zone = objclsRefrigProps.Enthalpy_V(refr, RG_File, Pdew)
                 End If
             End If
 
-            Comp_Eff = 100 * Fix_RGV_tp2 * 0.2931 * (HDis_Comp_Zone - HSuct_Comp_Zone) / Pwr2
+            Comp_Eff = 100 * MassFlow * 0.2931 * (HDis_Comp_Zone - HSuct_Comp_Zone) / Pwr2
             ' Efficiency at or above 100 is reported as 95.
             If Comp_Eff >= 100 Then
                 Comp_Eff = 95
@@ -409,105 +409,105 @@ Partial Public Class clsCalculations
 
             ' Power is already in watts and current in amps, so these two fields are the same in
             ' both unit systems.
-            MaxCorrs(2) = myRound(Pwr2, 9, RoundingMethod)
-            MaxCorrs(3) = myRound(Amps2, 12, RoundingMethod)
+            Outputs(2) = myRound(Pwr2, 9, RoundingMethod)
+            Outputs(3) = myRound(Amps2, 12, RoundingMethod)
 
             If UseMetric = True Then
-                If MaxCorrs(0) <> 3 Then
-                    MaxCorrs(0) = 1
+                If Outputs(0) <> 3 Then
+                    Outputs(0) = 1
                 End If
-                MaxCorrs(7) = Format(Round(objclsRefrigProps.Cnvrt(Suct_Comp_Zone, "PSItoBAR"), 1), "###.0") 'convert the suct press to bars
-                MaxCorrs(8) = Round(objclsRefrigProps.Cnvrt(Evap, "PSItoBAR"), 0) 'convert the cond press to bars
-                MaxCorrs(12) = Round(objclsRefrigProps.Cnvrt(TempO, "FtoC"), 1)
+                Outputs(7) = Format(Round(objclsRefrigProps.Cnvrt(Pdew, "PSItoBAR"), 1), "###.0") 'convert the suct press to bars
+                Outputs(8) = Round(objclsRefrigProps.Cnvrt(Pdewc, "PSItoBAR"), 0) 'convert the cond press to bars
+                Outputs(12) = Round(objclsRefrigProps.Cnvrt(TempO, "FtoC"), 1)
 
                 ' Any other CapUnits leaves fields 1, 10, 14 and 16 at 0. In the same way, any
                 ' other MFUnits leaves fields 4 and 9 at 0.
                 Select Case LCase(CapUnits)
                     Case "watts"
-                        MaxCorrs(1) = myRound(objclsRefrigProps.Cnvrt(BTUH_Evap_Zone, "BTUHtoW"), 3, RoundingMethod)
-                        MaxCorrs(10) = Round(objclsRefrigProps.Cnvrt(Heat_Cond_Zone_t1, "BTUHtoW"), 0)
-                        MaxCorrs(16) = myRound(objclsRefrigProps.Cnvrt(BTUH_Suct_Zone_Dis, "BTUHtoW"), 3, RoundingMethod)
-                        MaxCorrs(14) = Round(objclsRefrigProps.Cnvrt(BTUH_DumSH, "BTUHtoW"), 0)
+                        Outputs(1) = myRound(objclsRefrigProps.Cnvrt(BTUH_Evap_Zone, "BTUHtoW"), 3, RoundingMethod)
+                        Outputs(10) = Round(objclsRefrigProps.Cnvrt(Heat_Cond_Zone_t1, "BTUHtoW"), 0)
+                        Outputs(16) = myRound(objclsRefrigProps.Cnvrt(BTUH_Suct_Zone_Dis, "BTUHtoW"), 3, RoundingMethod)
+                        Outputs(14) = Round(objclsRefrigProps.Cnvrt(BTUH_DumSH, "BTUHtoW"), 0)
                     Case "kcal/hr"
-                        MaxCorrs(1) = myRound(objclsRefrigProps.Cnvrt(BTUH_Evap_Zone, "BTUHtokCalh"), 2, RoundingMethod)
-                        MaxCorrs(10) = Round(objclsRefrigProps.Cnvrt(Heat_Cond_Zone_t1, "BTUHtokCalh"), 0)
-                        MaxCorrs(16) = myRound(objclsRefrigProps.Cnvrt(BTUH_Suct_Zone_Dis, "BTUHtokCalh"), 2, RoundingMethod)
-                        MaxCorrs(14) = Round(objclsRefrigProps.Cnvrt(BTUH_DumSH, "BTUHtokCalh"), 0)
+                        Outputs(1) = myRound(objclsRefrigProps.Cnvrt(BTUH_Evap_Zone, "BTUHtokCalh"), 2, RoundingMethod)
+                        Outputs(10) = Round(objclsRefrigProps.Cnvrt(Heat_Cond_Zone_t1, "BTUHtokCalh"), 0)
+                        Outputs(16) = myRound(objclsRefrigProps.Cnvrt(BTUH_Suct_Zone_Dis, "BTUHtokCalh"), 2, RoundingMethod)
+                        Outputs(14) = Round(objclsRefrigProps.Cnvrt(BTUH_DumSH, "BTUHtokCalh"), 0)
                 End Select
 
                 Select Case LCase(MFUnits)
                     Case "g/s"
-                        MaxCorrs(4) = Round(objclsRefrigProps.Cnvrt(Fix_RGV_tp2, "LBHtoGS"), 0)
-                        MaxCorrs(9) = Round(objclsRefrigProps.Cnvrt(EconMassFlow, "LBHtoGS"), 1)
+                        Outputs(4) = Round(objclsRefrigProps.Cnvrt(MassFlow, "LBHtoGS"), 0)
+                        Outputs(9) = Round(objclsRefrigProps.Cnvrt(EconMassFlow, "LBHtoGS"), 1)
                     Case "kg/hr"
-                        MaxCorrs(4) = Round(objclsRefrigProps.Cnvrt(Fix_RGV_tp2, "LBStoKGH"), 0)
-                        MaxCorrs(9) = Round(objclsRefrigProps.Cnvrt(EconMassFlow, "LBStoKGH"), 1)
+                        Outputs(4) = Round(objclsRefrigProps.Cnvrt(MassFlow, "LBStoKGH"), 0)
+                        Outputs(9) = Round(objclsRefrigProps.Cnvrt(EconMassFlow, "LBStoKGH"), 1)
                 End Select
 
-                MaxCorrs(5) = myRound(objclsRefrigProps.Cnvrt(EER_Calc, "EERtoCOP"), 4, RoundingMethod)
-                MaxCorrs(6) = Round(objclsRefrigProps.Cnvrt(Hf_Dis_tp2, "FtoC"), 1)
+                Outputs(5) = myRound(objclsRefrigProps.Cnvrt(EER_Calc, "EERtoCOP"), 4, RoundingMethod)
+                Outputs(6) = Round(objclsRefrigProps.Cnvrt(LiqTemp, "FtoC"), 1)
                 ' In metric mode the interstage and economizer pressures are filled only when the
                 ' economizer is selected. Imperial mode always fills them.
                 If chkEconomizer Then
-                    MaxCorrs(11) = Round(objclsRefrigProps.Cnvrt(Psuct_Betw_Stages, "PSItoBAR"), 1)
-                    MaxCorrs(18) = Round(objclsRefrigProps.Cnvrt(EconVapP, "PSItoBAR"), 1)
+                    Outputs(11) = Round(objclsRefrigProps.Cnvrt(Psuct_Betw_Stages, "PSItoBAR"), 1)
+                    Outputs(18) = Round(objclsRefrigProps.Cnvrt(EconVapP, "PSItoBAR"), 1)
                 End If
-                MaxCorrs(13) = Round(objclsRefrigProps.Cnvrt(Water_GPM, "GPMtoM3H"), 2)
+                Outputs(13) = Round(objclsRefrigProps.Cnvrt(Water_GPM, "GPMtoM3H"), 2)
                 If cmbAutoSC = "Const Liq" Then
-                    MaxCorrs(15) = Round(objclsRefrigProps.Cnvrt(SC, "FtoC"), 1)
+                    Outputs(15) = Round(objclsRefrigProps.Cnvrt(SC, "FtoC"), 1)
                 Else
                     ' Outside Const Liq, SC is a difference, so it is scaled without the 32
                     ' offset.
-                    MaxCorrs(15) = Round(SC * 5 / 9, 1)
+                    Outputs(15) = Round(SC * 5 / 9, 1)
                 End If
-                MaxCorrs(17) = Round(objclsRefrigProps.Cnvrt(Hf_tp2, "FtoC"), 1)
-                MaxCorrs(19) = Round(Comp_Eff, 1)
+                Outputs(17) = Round(objclsRefrigProps.Cnvrt(EconSatTemp, "FtoC"), 1)
+                Outputs(19) = Round(Comp_Eff, 1)
 
                 blnIsMetricForDischargeTemp = UseMetric
                 MFUnitsForDischargeTemp = MFUnits
                 If blnIncDLT And blnFromRatingTable Then
                     ' This overrides field 6 using the already rounded and converted values in
                     ' fields 1, 2, 4, 9, 11 and 17, so it must stay after those assignments.
-                    MaxCorrs(6) = CalcDischargeTemp_(refr, Te, Tc, TempTc, TempPermitted_error - Hf_Dis_tp2 - CondSC, MaxCorrs(4), MaxCorrs(1), MaxCorrs(2), ProdType, AmbientTemp, AppCode, Model, True, MaxCorrs(17), CondSC, MaxCorrs(9), MaxCorrs(11))
+                    Outputs(6) = CalcDischargeTemp_(refr, Te, Tc, SuctGasTemp, TBubc - LiqTemp - CondSC, Outputs(4), Outputs(1), Outputs(2), ProdType, AmbientTemp, AppCode, Model, True, Outputs(17), CondSC, Outputs(9), Outputs(11))
                 End If
             Else
-                If MaxCorrs(0) <> 3 Then
-                    MaxCorrs(0) = 1
+                If Outputs(0) <> 3 Then
+                    Outputs(0) = 1
                 End If
-                MaxCorrs(1) = myRound(BTUH_Evap_Zone, 1, RoundingMethod)
-                MaxCorrs(4) = Round(Fix_RGV_tp2, 0)
-                MaxCorrs(5) = myRound(EER_Calc, 5, RoundingMethod)
-                MaxCorrs(6) = Round(Hf_Dis_tp2, 1)
+                Outputs(1) = myRound(BTUH_Evap_Zone, 1, RoundingMethod)
+                Outputs(4) = Round(MassFlow, 0)
+                Outputs(5) = myRound(EER_Calc, 5, RoundingMethod)
+                Outputs(6) = Round(LiqTemp, 1)
                 ' ProdType "B" reports the economizer flow as a whole number.
                 If ProdType = "B" Then
-                    MaxCorrs(9) = Round(EconMassFlow, 0)
+                    Outputs(9) = Round(EconMassFlow, 0)
                 Else
-                    MaxCorrs(9) = Round(EconMassFlow, 1)
+                    Outputs(9) = Round(EconMassFlow, 1)
                 End If
-                If (Suct_Comp_Zone - 14.7) < 10 Then
-                    MaxCorrs(7) = Round(Suct_Comp_Zone - 14.7, 1)
+                If (Pdew - 14.7) < 10 Then
+                    Outputs(7) = Round(Pdew - 14.7, 1)
                 Else
-                    MaxCorrs(7) = Round(Suct_Comp_Zone - 14.7, 0)
+                    Outputs(7) = Round(Pdew - 14.7, 0)
                 End If
-                MaxCorrs(8) = Round(Evap - 14.7, 0)
-                MaxCorrs(10) = Round(Heat_Cond_Zone_t1, 0)
-                MaxCorrs(11) = Round(Psuct_Betw_Stages - 14.7, 1)
-                MaxCorrs(12) = Round(TempO, 1)
-                MaxCorrs(13) = Round(Water_GPM, 2)
-                MaxCorrs(14) = Round(BTUH_DumSH, 0)
-                MaxCorrs(15) = Round(SC, 1)
-                MaxCorrs(16) = myRound(BTUH_Suct_Zone_Dis, 1, RoundingMethod)
-                MaxCorrs(18) = Round(EconVapP - 14.7, 1)
-                MaxCorrs(17) = Round(Hf_tp2, 1)
-                MaxCorrs(19) = Round(Comp_Eff, 1)
+                Outputs(8) = Round(Pdewc - 14.7, 0)
+                Outputs(10) = Round(Heat_Cond_Zone_t1, 0)
+                Outputs(11) = Round(Psuct_Betw_Stages - 14.7, 1)
+                Outputs(12) = Round(TempO, 1)
+                Outputs(13) = Round(Water_GPM, 2)
+                Outputs(14) = Round(BTUH_DumSH, 0)
+                Outputs(15) = Round(SC, 1)
+                Outputs(16) = myRound(BTUH_Suct_Zone_Dis, 1, RoundingMethod)
+                Outputs(18) = Round(EconVapP - 14.7, 1)
+                Outputs(17) = Round(EconSatTemp, 1)
+                Outputs(19) = Round(Comp_Eff, 1)
                 If blnIncDLT And blnFromRatingTable Then
-                    strDisTemp = CalcDischargeTemp_(refr, Te, Tc, TempTc, TempPermitted_error - Hf_Dis_tp2 - CondSC, MaxCorrs(4), MaxCorrs(1), MaxCorrs(2), ProdType, AmbientTemp, AppCode, Model, True, MaxCorrs(17), CondSC, MaxCorrs(9), MaxCorrs(11))
-                    MaxCorrs(6) = strDisTemp
+                    strDisTemp = CalcDischargeTemp_(refr, Te, Tc, SuctGasTemp, TBubc - LiqTemp - CondSC, Outputs(4), Outputs(1), Outputs(2), ProdType, AmbientTemp, AppCode, Model, True, Outputs(17), CondSC, Outputs(9), Outputs(11))
+                    Outputs(6) = strDisTemp
                 End If
             End If
 
             If ProdStart_StatusReturned = -61 Then
-                EnvRestrictString = "Allowed Power Input Exceeded"
+                RestrictionNotes = "Allowed Power Input Exceeded"
             End If
 
         End If
@@ -515,9 +515,9 @@ Partial Public Class clsCalculations
         ' Field order is 0 to 15, then the envelope text, then 16 to 19. The envelope text must
         ' not contain "|", or the fields shift. Numbers are formatted with the current culture's
         ' decimal separator.
-        PerfVals_Vapor1_ = "|" & MaxCorrs(0) & "|" & MaxCorrs(1) & "|" & MaxCorrs(2) & "|" & MaxCorrs(3) & "|" & MaxCorrs(4) & "|" & MaxCorrs(5) & "|" & MaxCorrs(6) & "|" & MaxCorrs(7) & "|" & MaxCorrs(8) & "|" & MaxCorrs(9) & "|" & MaxCorrs(10) & "|" & MaxCorrs(11) & "|" & MaxCorrs(12) & "|" & MaxCorrs(13) & "|" & MaxCorrs(14) & "|" & MaxCorrs(15) & "|" & EnvRestrictString & "|" & MaxCorrs(16) & "|"
-        PerfVals_Vapor1_ = PerfVals_Vapor1_ & MaxCorrs(17) & "|" & MaxCorrs(18) & "|"
-        PerfVals_Vapor1_ = PerfVals_Vapor1_ & MaxCorrs(19) & "|"
+        PerfVals_Vapor1_ = "|" & Outputs(0) & "|" & Outputs(1) & "|" & Outputs(2) & "|" & Outputs(3) & "|" & Outputs(4) & "|" & Outputs(5) & "|" & Outputs(6) & "|" & Outputs(7) & "|" & Outputs(8) & "|" & Outputs(9) & "|" & Outputs(10) & "|" & Outputs(11) & "|" & Outputs(12) & "|" & Outputs(13) & "|" & Outputs(14) & "|" & Outputs(15) & "|" & RestrictionNotes & "|" & Outputs(16) & "|"
+        PerfVals_Vapor1_ = PerfVals_Vapor1_ & Outputs(17) & "|" & Outputs(18) & "|"
+        PerfVals_Vapor1_ = PerfVals_Vapor1_ & Outputs(19) & "|"
 
     End Function
 
