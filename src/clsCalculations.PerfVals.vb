@@ -24,22 +24,21 @@ Partial Public Class clsCalculations
         Dim AmpCoeff(10) As Double
         Dim MFlowCoeff(10) As Double
 
-        Dim TcForHighModeSearch As Double
-        Dim WorkingPath As String
+        Dim CallerTc As Double
         Dim ErrorString As String
-        Dim ErrFlagRow As Single
+        Dim Restrict_Env_Flag As Single
 
-        Dim FirstSatSucPressure As Double
-        Dim SecondSatSucPressure As Double
-        Dim MaxTcForExtrp As Double
-        Dim MidPc As Double
+        Dim CondPressure As Double
+        Dim SuctPressure As Double
+        Dim CondDewPress As Double
+        Dim CondBubPress As Double
         Dim Pd As Double
-        Dim SCForSHLimitCalc As Double
-        Dim Ps As Double
+        Dim SuctDewPress As Double
+        Dim SuctBubPress As Double
         Dim MidPs As Double
         Dim BuLiqTdew As Double
-        Dim FirstSatSucLiqTemp As Double
-        Dim FirstSatSucLiqEnthalpy As Double
+        Dim LiqTemp As Double
+        Dim LiqEnthalpy As Double
         Dim DewTbubble As Double
         Dim TDew As Double
         Dim DewSCEnth As Double
@@ -52,8 +51,6 @@ Partial Public Class clsCalculations
 
         Dim DefYorX As Boolean
         Dim SH_Used As Double
-        Dim FirstSCFM As Integer
-        Dim FirstBoardInputsString As String
         Dim word_array() As String
         Dim CapIdx As Integer
         Dim PwrIdx As Integer
@@ -74,13 +71,13 @@ Partial Public Class clsCalculations
         Dim FirstVapVol As Double
         Dim SecondVapVol As Double
         Dim FirstSatTemp As Double
-        Dim FirstAmmoniaSHrg As Double
+        Dim FileLiqTemp As Double
         Dim AuxRGEnth As Double
         Dim AuxFileLiqEnth As Double
         Dim MFlowSHS As Double
         Dim AuxMFlow As Double
         Dim AuxSHEnth As Double
-        Dim CorrectedSHrg As Double
+        Dim AuxLiqTemp As Double
         Dim AuxLiqEnth As Double
         Dim AuxCapBTUH As Double
         Dim AuxEER As Double
@@ -92,7 +89,7 @@ Partial Public Class clsCalculations
         Dim NewSCTemp As Double
         Dim FirstEvapEnth As Double
         Dim SecondEvapEnth As Double
-        Dim THEnthalpy As Double
+        Dim FileLiqEnthalpy As Double
         Dim FirstLiqEnthalpy As Double
         Dim FirstUsefulEnthalpyChange As Double
         Dim SecondUsefulEnthalpyChange As Double
@@ -111,23 +108,21 @@ Partial Public Class clsCalculations
         Dim IsenDischTemp As Double
         Dim IsenDischEnth As Double
         Dim SucEnth As Double
-        Dim ReturnedFCPr As Double
+        Dim Comp_Eff As Double
         Dim FirstDLTString As String
 
         ' Keeps the caller's condensing temperature before metric conversion and the 407C
         ' substitutions change Tc. The imperial discharge-temperature call uses it.
-        TcForHighModeSearch = Tc
-
-        WorkingPath = Application.StartupPath
+        CallerTc = Tc
 
         ReturnStr(0) = 1
         ErrorString = "Envelope Restrictions will be shown here."
         ' Restriction checking is on only when a restriction envelope string is given; "|" alone
         ' counts as none.
         If RestrictEnvString = "|" Or RestrictEnvString = "" Then
-            ErrFlagRow = 0
+            Restrict_Env_Flag = 0
         Else
-            ErrFlagRow = 1
+            Restrict_Env_Flag = 1
         End If
 
         ' Check the envelope
@@ -142,15 +137,15 @@ Partial Public Class clsCalculations
             ' they report as -14.7 psig.
             If refr <> "704A" Then
                 If UseMetric = True Then
-                    FirstSatSucPressure = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt((Tc), "CtoF"))
-                    SecondSatSucPressure = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt((Te), "CtoF"))
+                    CondPressure = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt((Tc), "CtoF"))
+                    SuctPressure = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt((Te), "CtoF"))
                     ' The 407C blocks below work in °F, as the calculation inside the envelope does.
                     Te = objclsRefrigProps.Cnvrt(Te, "CtoF")
                     Tc = objclsRefrigProps.Cnvrt(Tc, "CtoF")
                     SC = SC * 9 / 5
                 Else
-                    FirstSatSucPressure = objclsRefrigProps.P_Dew(refr, (Tc))
-                    SecondSatSucPressure = objclsRefrigProps.P_Dew(refr, (Te))
+                    CondPressure = objclsRefrigProps.P_Dew(refr, (Tc))
+                    SuctPressure = objclsRefrigProps.P_Dew(refr, (Te))
                 End If
 
                 ' The "D" flag forces the dew-point conversion path. ConvMid_Dew is ByVal, so the
@@ -162,59 +157,59 @@ Partial Public Class clsCalculations
                 ' 407C has glide, so discharge pressure is the average of the dew and bubble
                 ' pressures at Tc. For example, dew 300 psia and bubble 320 psia give 310 psia.
                 If refr = "407C" And ConvMid_Dew = False Then
-                    MaxTcForExtrp = objclsRefrigProps.P_Dew(refr, (Tc))
-                    MidPc = objclsRefrigProps.P_Bubble(refr, (Tc))
-                    Pd = (MaxTcForExtrp + MidPc) / 2
+                    CondDewPress = objclsRefrigProps.P_Dew(refr, (Tc))
+                    CondBubPress = objclsRefrigProps.P_Bubble(refr, (Tc))
+                    Pd = (CondDewPress + CondBubPress) / 2
 
-                    FirstSatSucPressure = Pd
+                    CondPressure = Pd
 
-                    SCForSHLimitCalc = objclsRefrigProps.P_Dew(refr, (Te))
-                    Ps = objclsRefrigProps.P_Bubble(refr, (Te))
-                    MidPs = (SCForSHLimitCalc + Ps) / 2
+                    SuctDewPress = objclsRefrigProps.P_Dew(refr, (Te))
+                    SuctBubPress = objclsRefrigProps.P_Bubble(refr, (Te))
+                    MidPs = (SuctDewPress + SuctBubPress) / 2
 
-                    SecondSatSucPressure = MidPs
+                    SuctPressure = MidPs
 
-                    BuLiqTdew = objclsRefrigProps.T_Bubble(refr, MaxTcForExtrp)
-                    FirstSatSucLiqTemp = BuLiqTdew - SC
+                    BuLiqTdew = objclsRefrigProps.T_Bubble(refr, CondDewPress)
+                    LiqTemp = BuLiqTdew - SC
 
-                    FirstSatSucLiqEnthalpy = objclsRefrigProps.Enthalpy_L(refr, FirstSatSucLiqTemp)
+                    LiqEnthalpy = objclsRefrigProps.Enthalpy_L(refr, LiqTemp)
                     '407C SC enthalpy at dewpoint
-                    DewTbubble = objclsRefrigProps.T_Bubble(refr, SCForSHLimitCalc)
-                    TDew = objclsRefrigProps.T_Dew(refr, SCForSHLimitCalc)
+                    DewTbubble = objclsRefrigProps.T_Bubble(refr, SuctDewPress)
+                    TDew = objclsRefrigProps.T_Dew(refr, SuctDewPress)
 
                     DewSCEnth = objclsRefrigProps.Enthalpy_L(refr, DewTbubble)
-                    DewV_enth = objclsRefrigProps.Enthalpy_V(refr, TDew, SCForSHLimitCalc)
+                    DewV_enth = objclsRefrigProps.Enthalpy_V(refr, TDew, SuctDewPress)
 
                     ' Interpolates the evaporator inlet temperature from the subcooled liquid
                     ' enthalpy. The fraction (hLiq - hBubble)/(hVap - hBubble) positions it
                     ' between the bubble and dew temperatures at suction dew pressure. With
                     ' fraction 0.25, bubble 20 F and dew 30 F, the result is 22.5 F.
-                    DewT = ((FirstSatSucLiqEnthalpy - DewSCEnth) / (DewV_enth - DewSCEnth)) * (TDew - DewTbubble) + DewTbubble
+                    DewT = ((LiqEnthalpy - DewSCEnth) / (DewV_enth - DewSCEnth)) * (TDew - DewTbubble) + DewTbubble
                     MidDewT = (DewT + TDew) / 2
 
                     ' Suction pressure becomes the average of the dew pressure at Te and the
                     ' bubble pressure at the mid-glide temperature.
-                    SecondSatSucPressure = (objclsRefrigProps.P_Bubble(refr, MidDewT) + SCForSHLimitCalc) / 2
+                    SuctPressure = (objclsRefrigProps.P_Bubble(refr, MidDewT) + SuctDewPress) / 2
                 End If
                 If ConvMid_Dew = True Then
-                    MaxTcForExtrp = objclsRefrigProps.P_Dew(refr, (Tc))
-                    MidPc = objclsRefrigProps.P_Bubble(refr, (Tc))
-                    Pd = (MaxTcForExtrp + MidPc) / 2
+                    CondDewPress = objclsRefrigProps.P_Dew(refr, (Tc))
+                    CondBubPress = objclsRefrigProps.P_Bubble(refr, (Tc))
+                    Pd = (CondDewPress + CondBubPress) / 2
 
-                    SCForSHLimitCalc = objclsRefrigProps.P_Dew(refr, (Te))
-                    BuLiqTdew = objclsRefrigProps.T_Bubble(refr, MaxTcForExtrp)
+                    SuctDewPress = objclsRefrigProps.P_Dew(refr, (Te))
+                    BuLiqTdew = objclsRefrigProps.T_Bubble(refr, CondDewPress)
                     MidTdew = (BuLiqTdew + Tc) / 2
-                    FirstSatSucLiqTemp = BuLiqTdew - SC
+                    LiqTemp = BuLiqTdew - SC
 
-                    FirstSatSucLiqEnthalpy = objclsRefrigProps.Enthalpy_L(refr, FirstSatSucLiqTemp)
+                    LiqEnthalpy = objclsRefrigProps.Enthalpy_L(refr, LiqTemp)
                     '407C SC enthalpy at dewpoint
-                    DewTbubble = objclsRefrigProps.T_Bubble(refr, SCForSHLimitCalc)
-                    TDew = objclsRefrigProps.T_Dew(refr, SCForSHLimitCalc)
+                    DewTbubble = objclsRefrigProps.T_Bubble(refr, SuctDewPress)
+                    TDew = objclsRefrigProps.T_Dew(refr, SuctDewPress)
 
                     DewSCEnth = objclsRefrigProps.Enthalpy_L(refr, DewTbubble)
-                    DewV_enth = objclsRefrigProps.Enthalpy_V(refr, TDew, SCForSHLimitCalc)
+                    DewV_enth = objclsRefrigProps.Enthalpy_V(refr, TDew, SuctDewPress)
 
-                    DewT = ((FirstSatSucLiqEnthalpy - DewSCEnth) / (DewV_enth - DewSCEnth)) * (TDew - DewTbubble) + DewTbubble
+                    DewT = ((LiqEnthalpy - DewSCEnth) / (DewV_enth - DewSCEnth)) * (TDew - DewTbubble) + DewTbubble
                     MidDewT = (DewT + TDew) / 2
                     'Backup 407_C values to send to SH limits method
 
@@ -233,8 +228,8 @@ Partial Public Class clsCalculations
                     End If
                 End If
 SkipConvMidDew:
-                ''STOP Execution if Pc or Ps is absurd
-                If FirstSatSucPressure = -999 Or SecondSatSucPressure = -999 Then
+                ''STOP Execution if CondPressure or SuctPressure is absurd
+                If CondPressure = -999 Or SuctPressure = -999 Then
                     GoTo Error_Renamed
                 End If
             End If
@@ -243,27 +238,27 @@ SkipConvMidDew:
             If UseMetric = True Then
                 ' Metric output gives suction pressure in bar to one decimal and discharge
                 ' pressure in whole bar.
-                ReturnStr(7) = Format(Math.Round(objclsRefrigProps.Cnvrt(SecondSatSucPressure, "PSItoBAR"), 1), "###.0")
-                ReturnStr(8) = Math.Round(objclsRefrigProps.Cnvrt(FirstSatSucPressure, "PSItoBAR"), 0)
+                ReturnStr(7) = Format(Math.Round(objclsRefrigProps.Cnvrt(SuctPressure, "PSItoBAR"), 1), "###.0")
+                ReturnStr(8) = Math.Round(objclsRefrigProps.Cnvrt(CondPressure, "PSItoBAR"), 0)
             Else
                 ' Absolute pressure becomes gauge by subtracting 14.7. Below 10 psig one decimal
                 ' is kept, so 22.4 psia gives 7.7 psig, while 50.2 psia gives 36.
-                If SecondSatSucPressure - 14.7 < 10 Then
-                    ReturnStr(7) = Math.Round(SecondSatSucPressure - 14.7, 1)
+                If SuctPressure - 14.7 < 10 Then
+                    ReturnStr(7) = Math.Round(SuctPressure - 14.7, 1)
                 Else
-                    ReturnStr(7) = Math.Round(SecondSatSucPressure - 14.7, 0)
+                    ReturnStr(7) = Math.Round(SuctPressure - 14.7, 0)
                 End If
-                ReturnStr(8) = Math.Round(FirstSatSucPressure - 14.7, 0)
+                ReturnStr(8) = Math.Round(CondPressure - 14.7, 0)
             End If
 
 
         Else
 
             ' Envelope Restriction
-            If ErrFlagRow = 1 Then
+            If Restrict_Env_Flag = 1 Then
                 ' Here a result of 0 flags the restriction. The message becomes the caller's notes
                 ' and the calculation still runs.
-                If objclsTemplates.outsideEnv_(Te, Tc, ErrFlagRow, RestrictEnvString) = 0 Then
+                If objclsTemplates.outsideEnv_(Te, Tc, Restrict_Env_Flag, RestrictEnvString) = 0 Then
                     ErrorString = EnvelopeRestrictionNotes
                     ReturnStr(0) = 3
                 Else
@@ -340,11 +335,6 @@ SkipConvMidDew:
                 ReturnStr(0) = 4
             Else
 
-                FirstSCFM = -1
-
-
-                FirstBoardInputsString = ""
-
                 ' Compute correction values
                 word_array = cc.Split("|"c)
                 ' Coefficient strings have a leading and trailing "|", so the first and last split
@@ -371,9 +361,9 @@ SkipConvMidDew:
 
                 ' Te and Tc are already in Fahrenheit here, so no conversion is needed.
                 If refr <> "704A" Then
-                    FirstSatSucPressure = objclsRefrigProps.P_Dew(refr, (Tc))
-                    SecondSatSucPressure = objclsRefrigProps.P_Dew(refr, (Te))
-                    If FirstSatSucPressure = -999 Or SecondSatSucPressure = -999 Then
+                    CondPressure = objclsRefrigProps.P_Dew(refr, (Tc))
+                    SuctPressure = objclsRefrigProps.P_Dew(refr, (Te))
+                    If CondPressure = -999 Or SuctPressure = -999 Then
                         GoTo Error_Renamed
                     End If
                 End If
@@ -382,41 +372,41 @@ SkipConvMidDew:
                 End If
 
                 If refr = "407C" And ConvMid_Dew = False Then
-                    MaxTcForExtrp = objclsRefrigProps.P_Dew(refr, (Tc))
-                    MidPc = objclsRefrigProps.P_Bubble(refr, (Tc))
-                    Pd = (MaxTcForExtrp + MidPc) / 2
-                    FirstSatSucPressure = Pd
-                    SCForSHLimitCalc = objclsRefrigProps.P_Dew(refr, (Te))
-                    Ps = objclsRefrigProps.P_Bubble(refr, (Te))
-                    MidPs = (SCForSHLimitCalc + Ps) / 2
-                    SecondSatSucPressure = MidPs
-                    BuLiqTdew = objclsRefrigProps.T_Bubble(refr, MaxTcForExtrp)
-                    FirstSatSucLiqTemp = BuLiqTdew - SC
-                    FirstSatSucLiqEnthalpy = objclsRefrigProps.Enthalpy_L(refr, FirstSatSucLiqTemp)
+                    CondDewPress = objclsRefrigProps.P_Dew(refr, (Tc))
+                    CondBubPress = objclsRefrigProps.P_Bubble(refr, (Tc))
+                    Pd = (CondDewPress + CondBubPress) / 2
+                    CondPressure = Pd
+                    SuctDewPress = objclsRefrigProps.P_Dew(refr, (Te))
+                    SuctBubPress = objclsRefrigProps.P_Bubble(refr, (Te))
+                    MidPs = (SuctDewPress + SuctBubPress) / 2
+                    SuctPressure = MidPs
+                    BuLiqTdew = objclsRefrigProps.T_Bubble(refr, CondDewPress)
+                    LiqTemp = BuLiqTdew - SC
+                    LiqEnthalpy = objclsRefrigProps.Enthalpy_L(refr, LiqTemp)
                     '407C SC enthalpy at dewpoint
-                    DewTbubble = objclsRefrigProps.T_Bubble(refr, SCForSHLimitCalc)
-                    TDew = objclsRefrigProps.T_Dew(refr, SCForSHLimitCalc)
+                    DewTbubble = objclsRefrigProps.T_Bubble(refr, SuctDewPress)
+                    TDew = objclsRefrigProps.T_Dew(refr, SuctDewPress)
                     DewSCEnth = objclsRefrigProps.Enthalpy_L(refr, DewTbubble)
-                    DewV_enth = objclsRefrigProps.Enthalpy_V(refr, TDew, SCForSHLimitCalc)
-                    DewT = ((FirstSatSucLiqEnthalpy - DewSCEnth) / (DewV_enth - DewSCEnth)) * (TDew - DewTbubble) + DewTbubble
+                    DewV_enth = objclsRefrigProps.Enthalpy_V(refr, TDew, SuctDewPress)
+                    DewT = ((LiqEnthalpy - DewSCEnth) / (DewV_enth - DewSCEnth)) * (TDew - DewTbubble) + DewTbubble
                     MidDewT = (DewT + TDew) / 2
-                    SecondSatSucPressure = (objclsRefrigProps.P_Bubble(refr, MidDewT) + SCForSHLimitCalc) / 2
+                    SuctPressure = (objclsRefrigProps.P_Bubble(refr, MidDewT) + SuctDewPress) / 2
                 End If
                 If ConvMid_Dew = True Then
-                    MaxTcForExtrp = objclsRefrigProps.P_Dew(refr, (Tc))
-                    MidPc = objclsRefrigProps.P_Bubble(refr, (Tc))
-                    Pd = (MaxTcForExtrp + MidPc) / 2
-                    SCForSHLimitCalc = objclsRefrigProps.P_Dew(refr, (Te))
-                    BuLiqTdew = objclsRefrigProps.T_Bubble(refr, MaxTcForExtrp)
+                    CondDewPress = objclsRefrigProps.P_Dew(refr, (Tc))
+                    CondBubPress = objclsRefrigProps.P_Bubble(refr, (Tc))
+                    Pd = (CondDewPress + CondBubPress) / 2
+                    SuctDewPress = objclsRefrigProps.P_Dew(refr, (Te))
+                    BuLiqTdew = objclsRefrigProps.T_Bubble(refr, CondDewPress)
                     MidTdew = (BuLiqTdew + Tc) / 2
-                    FirstSatSucLiqTemp = BuLiqTdew - SC
-                    FirstSatSucLiqEnthalpy = objclsRefrigProps.Enthalpy_L(refr, FirstSatSucLiqTemp)
+                    LiqTemp = BuLiqTdew - SC
+                    LiqEnthalpy = objclsRefrigProps.Enthalpy_L(refr, LiqTemp)
                     '407C SC enthalpy at dewpoint
-                    DewTbubble = objclsRefrigProps.T_Bubble(refr, SCForSHLimitCalc)
-                    TDew = objclsRefrigProps.T_Dew(refr, SCForSHLimitCalc)
+                    DewTbubble = objclsRefrigProps.T_Bubble(refr, SuctDewPress)
+                    TDew = objclsRefrigProps.T_Dew(refr, SuctDewPress)
                     DewSCEnth = objclsRefrigProps.Enthalpy_L(refr, DewTbubble)
-                    DewV_enth = objclsRefrigProps.Enthalpy_V(refr, TDew, SCForSHLimitCalc)
-                    DewT = ((FirstSatSucLiqEnthalpy - DewSCEnth) / (DewV_enth - DewSCEnth)) * (TDew - DewTbubble) + DewTbubble
+                    DewV_enth = objclsRefrigProps.Enthalpy_V(refr, TDew, SuctDewPress)
+                    DewT = ((LiqEnthalpy - DewSCEnth) / (DewV_enth - DewSCEnth)) * (TDew - DewTbubble) + DewTbubble
                     MidDewT = (DewT + TDew) / 2
                     'Backup 407_C values to send to SH limits method
                     BackupTe = Te
@@ -471,13 +461,13 @@ SkipConvMidDew2:
                         VolFactor = 0.62
                     End If
 
-                    FirstVapVol = objclsRefrigProps.Vapor_Vol(refr, SH_Used, SecondSatSucPressure)
-                    SecondVapVol = objclsRefrigProps.Vapor_Vol(refr, RG_File, SecondSatSucPressure)
+                    FirstVapVol = objclsRefrigProps.Vapor_Vol(refr, SH_Used, SuctPressure)
+                    SecondVapVol = objclsRefrigProps.Vapor_Vol(refr, RG_File, SuctPressure)
 
-                    FirstSatTemp = objclsRefrigProps.T_Bubble(refr, FirstSatSucPressure)
-                    FirstAmmoniaSHrg = FirstSatTemp - SC_File
-                    AuxRGEnth = objclsRefrigProps.Enthalpy_V(refr, RG_File, SecondSatSucPressure)
-                    AuxFileLiqEnth = objclsRefrigProps.Enthalpy_L(refr, FirstAmmoniaSHrg)
+                    FirstSatTemp = objclsRefrigProps.T_Bubble(refr, CondPressure)
+                    FileLiqTemp = FirstSatTemp - SC_File
+                    AuxRGEnth = objclsRefrigProps.Enthalpy_V(refr, RG_File, SuctPressure)
+                    AuxFileLiqEnth = objclsRefrigProps.Enthalpy_L(refr, FileLiqTemp)
                     ' This is the rating mass flow: rated capacity over the enthalpy rise from
                     ' file-subcooled liquid to file return gas.
                     MFlowSHS = FirstCapBTUH / (AuxRGEnth - AuxFileLiqEnth)
@@ -486,12 +476,12 @@ SkipConvMidDew2:
                     ' VolFactor 0.62 scales flow by 1.031.
                     AuxMFlow = (1 + (VolFactor * ((SecondVapVol / FirstVapVol) - 1))) * MFlowSHS
 
-                    AuxSHEnth = objclsRefrigProps.Enthalpy_V(refr, SH_Used, SecondSatSucPressure)
-                    CorrectedSHrg = FirstSatTemp - SC
-                    AuxLiqEnth = objclsRefrigProps.Enthalpy_L(refr, CorrectedSHrg)
+                    AuxSHEnth = objclsRefrigProps.Enthalpy_V(refr, SH_Used, SuctPressure)
+                    AuxLiqTemp = FirstSatTemp - SC
+                    AuxLiqEnth = objclsRefrigProps.Enthalpy_L(refr, AuxLiqTemp)
                     AuxCapBTUH = AuxMFlow * (AuxSHEnth - AuxLiqEnth)
                     AuxEER = AuxCapBTUH / FirstPowerWatts
-                    AuxUsefulCap = AuxMFlow * (objclsRefrigProps.Enthalpy_V(refr, (Te + UsefulSH), SecondSatSucPressure) - AuxLiqEnth)
+                    AuxUsefulCap = AuxMFlow * (objclsRefrigProps.Enthalpy_V(refr, (Te + UsefulSH), SuctPressure) - AuxLiqEnth)
                 End If
 
                 If refr = "407C" Then
@@ -499,7 +489,7 @@ SkipConvMidDew2:
                     ' suction pressure, because Te may hold a mid-point value. DefYorX becomes
                     ' True only in default mode here, which makes discharge use the file return
                     ' gas.
-                    TeDew = objclsRefrigProps.T_Dew(refr, SecondSatSucPressure)
+                    TeDew = objclsRefrigProps.T_Dew(refr, SuctPressure)
                     '''''SH limits========
                     ' 407C has Dew Pt active for RG
                     ' If default Y then set SHrg to RTF Rg temps
@@ -536,30 +526,30 @@ SkipConvMidDew2:
                     End If
 
                     ' Reset Tc1 (Condensing temperature) to the bubble point temperature for Table 1 Condense Temp.
-                    Tc = objclsRefrigProps.T_Bubble(refr, FirstSatSucPressure)
+                    Tc = objclsRefrigProps.T_Bubble(refr, CondPressure)
                 End If
 
                 ' The SC temp is the SC difference below Tbubble
-                TbubbleCond = objclsRefrigProps.T_Bubble(refr, FirstSatSucPressure)
+                TbubbleCond = objclsRefrigProps.T_Bubble(refr, CondPressure)
                 ' Liquid temperatures are subcooling below the bubble temperature at discharge
                 ' pressure, for both the file and the actual subcooling.
                 NewSC_FileTemp = TbubbleCond - SC_File
                 NewSCTemp = TbubbleCond - SC
 
                 ' Compute for evaporator side information
-                FirstEvapEnth = objclsRefrigProps.Enthalpy_V(refr, SH_Used, SecondSatSucPressure)
-                SecondEvapEnth = objclsRefrigProps.Enthalpy_V(refr, RG_File, SecondSatSucPressure)
-                THEnthalpy = objclsRefrigProps.Enthalpy_L(refr, NewSC_FileTemp)
+                FirstEvapEnth = objclsRefrigProps.Enthalpy_V(refr, SH_Used, SuctPressure)
+                SecondEvapEnth = objclsRefrigProps.Enthalpy_V(refr, RG_File, SuctPressure)
+                FileLiqEnthalpy = objclsRefrigProps.Enthalpy_L(refr, NewSC_FileTemp)
                 FirstLiqEnthalpy = objclsRefrigProps.Enthalpy_L(refr, NewSCTemp)
 
                 ' Useful change uses the actual suction state and subcooling; the net change uses
                 ' the file conditions the coefficients were rated at.
                 FirstUsefulEnthalpyChange = FirstEvapEnth - FirstLiqEnthalpy
                 SecondUsefulEnthalpyChange = SecondEvapEnth - FirstEvapEnth
-                FirstNetEnthalpyChange = SecondEvapEnth - THEnthalpy
+                FirstNetEnthalpyChange = SecondEvapEnth - FileLiqEnthalpy
 
-                RGVapVol = objclsRefrigProps.Vapor_Vol(refr, RG_File, SecondSatSucPressure)
-                SHVapVol = objclsRefrigProps.Vapor_Vol(refr, SH_Used, SecondSatSucPressure)
+                RGVapVol = objclsRefrigProps.Vapor_Vol(refr, RG_File, SuctPressure)
+                SHVapVol = objclsRefrigProps.Vapor_Vol(refr, SH_Used, SuctPressure)
 
                 If CFH = 0 Then
                     ' The rating mass flow is scaled by the ratio of specific volumes. For
@@ -586,33 +576,33 @@ SkipConvMidDew2:
                 End If
 
                 ' Useful capacity counts superheat only up to Te + UsefulSH.
-                UsefulCapBTUH = FirstMFlow * (objclsRefrigProps.Enthalpy_V(refr, Te + UsefulSH, SecondSatSucPressure) - FirstLiqEnthalpy)
+                UsefulCapBTUH = FirstMFlow * (objclsRefrigProps.Enthalpy_V(refr, Te + UsefulSH, SuctPressure) - FirstLiqEnthalpy)
 
                 If refr <> "704A" Then
                     If DefYorX = False Then
                         If refr = "407C" Then
                             ' For 407C the isentropic estimate uses the dew pressures, not the
                             ' averaged ones.
-                            SucEntropy = objclsRefrigProps.Entropy_V(refr, SH_Used, SCForSHLimitCalc)
-                            IsenDischTemp = objclsRefrigProps.T_ps(refr, MaxTcForExtrp, SucEntropy)
-                            IsenDischEnth = objclsRefrigProps.Enthalpy_V(refr, IsenDischTemp, MaxTcForExtrp)
-                            SucEnth = objclsRefrigProps.Enthalpy_V(refr, SH_Used, SCForSHLimitCalc)
+                            SucEntropy = objclsRefrigProps.Entropy_V(refr, SH_Used, SuctDewPress)
+                            IsenDischTemp = objclsRefrigProps.T_ps(refr, CondDewPress, SucEntropy)
+                            IsenDischEnth = objclsRefrigProps.Enthalpy_V(refr, IsenDischTemp, CondDewPress)
+                            SucEnth = objclsRefrigProps.Enthalpy_V(refr, SH_Used, SuctDewPress)
                         Else
-                            SucEntropy = objclsRefrigProps.Entropy_V(refr, SH_Used, SecondSatSucPressure)
-                            IsenDischTemp = objclsRefrigProps.T_ps(refr, FirstSatSucPressure, SucEntropy)
-                            IsenDischEnth = objclsRefrigProps.Enthalpy_V(refr, IsenDischTemp, FirstSatSucPressure)
-                            SucEnth = objclsRefrigProps.Enthalpy_V(refr, SH_Used, SecondSatSucPressure)
+                            SucEntropy = objclsRefrigProps.Entropy_V(refr, SH_Used, SuctPressure)
+                            IsenDischTemp = objclsRefrigProps.T_ps(refr, CondPressure, SucEntropy)
+                            IsenDischEnth = objclsRefrigProps.Enthalpy_V(refr, IsenDischTemp, CondPressure)
+                            SucEnth = objclsRefrigProps.Enthalpy_V(refr, SH_Used, SuctPressure)
                         End If
                     ElseIf refr = "407C" Then
-                        SucEntropy = objclsRefrigProps.Entropy_V(refr, RG_File, SCForSHLimitCalc)
-                        IsenDischTemp = objclsRefrigProps.T_ps(refr, MaxTcForExtrp, SucEntropy)
-                        IsenDischEnth = objclsRefrigProps.Enthalpy_V(refr, IsenDischTemp, MaxTcForExtrp)
-                        SucEnth = objclsRefrigProps.Enthalpy_V(refr, RG_File, SCForSHLimitCalc)
+                        SucEntropy = objclsRefrigProps.Entropy_V(refr, RG_File, SuctDewPress)
+                        IsenDischTemp = objclsRefrigProps.T_ps(refr, CondDewPress, SucEntropy)
+                        IsenDischEnth = objclsRefrigProps.Enthalpy_V(refr, IsenDischTemp, CondDewPress)
+                        SucEnth = objclsRefrigProps.Enthalpy_V(refr, RG_File, SuctDewPress)
                     Else
-                        SucEntropy = objclsRefrigProps.Entropy_V(refr, RG_File, SecondSatSucPressure)
-                        IsenDischTemp = objclsRefrigProps.T_ps(refr, FirstSatSucPressure, SucEntropy)
-                        IsenDischEnth = objclsRefrigProps.Enthalpy_V(refr, IsenDischTemp, FirstSatSucPressure)
-                        SucEnth = objclsRefrigProps.Enthalpy_V(refr, RG_File, SecondSatSucPressure)
+                        SucEntropy = objclsRefrigProps.Entropy_V(refr, RG_File, SuctPressure)
+                        IsenDischTemp = objclsRefrigProps.T_ps(refr, CondPressure, SucEntropy)
+                        IsenDischEnth = objclsRefrigProps.Enthalpy_V(refr, IsenDischTemp, CondPressure)
+                        SucEnth = objclsRefrigProps.Enthalpy_V(refr, RG_File, SuctPressure)
                     End If
                 End If
 
@@ -620,12 +610,12 @@ SkipConvMidDew2:
                 ' converts that to watts. For example, 300 lb/h * 20 BTU/lb = 6000 BTU/h = 1758.6
                 ' W, and over 2500 W that is 70.3. For 704A both enthalpies stay 0, so the result
                 ' is 0.
-                ReturnedFCPr = 100 * FirstMFlow * 0.2931 * (IsenDischEnth - SucEnth) / FirstPowerWatts
+                Comp_Eff = 100 * FirstMFlow * 0.2931 * (IsenDischEnth - SucEnth) / FirstPowerWatts
 
 
-                If ReturnedFCPr >= 100 Then
+                If Comp_Eff >= 100 Then
                     ' Any value of 100 or more is reported as 95.
-                    ReturnedFCPr = 95
+                    Comp_Eff = 95
                 End If
 
                 If UseMetric = True Then
@@ -661,10 +651,10 @@ SkipConvMidDew2:
                     If blnIncDLT = True And blnFromRatingTable = True Then
                         ReturnStr(6) = CalcDischargeTemp_(refr, Te, Tc, SH_Used, SC, ReturnStr(4), ReturnStr(1), ReturnStr(2), ProdType, AmbientTemp, AppCode, Model, False, 0, 0, 0, 0)
                     Else
-                        ReturnStr(6) = Math.Round(ReturnedFCPr, 1)
+                        ReturnStr(6) = Math.Round(Comp_Eff, 1)
                     End If
-                    ReturnStr(7) = Format(Math.Round(objclsRefrigProps.Cnvrt(SecondSatSucPressure, "PSItoBAR"), 1), "###.0")
-                    ReturnStr(8) = Math.Round(objclsRefrigProps.Cnvrt(FirstSatSucPressure, "PSItoBAR"), 0)
+                    ReturnStr(7) = Format(Math.Round(objclsRefrigProps.Cnvrt(SuctPressure, "PSItoBAR"), 1), "###.0")
+                    ReturnStr(8) = Math.Round(objclsRefrigProps.Cnvrt(CondPressure, "PSItoBAR"), 0)
 
                 Else
 
@@ -676,13 +666,13 @@ SkipConvMidDew2:
                         ReturnStr(3) = myRound(FirstAmps, 12, RoundingMethod)
                         ReturnStr(4) = Math.Round(AuxMFlow, 0)
                         ReturnStr(5) = myRound(AuxEER, 5, RoundingMethod)
-                        ReturnStr(6) = Math.Round(ReturnedFCPr, 1)
-                        If (SecondSatSucPressure - 14.7) < 10 Then
-                            ReturnStr(7) = Math.Round(SecondSatSucPressure - 14.7, 1)
+                        ReturnStr(6) = Math.Round(Comp_Eff, 1)
+                        If (SuctPressure - 14.7) < 10 Then
+                            ReturnStr(7) = Math.Round(SuctPressure - 14.7, 1)
                         Else
-                            ReturnStr(7) = Math.Round(SecondSatSucPressure - 14.7, 0)
+                            ReturnStr(7) = Math.Round(SuctPressure - 14.7, 0)
                         End If
-                        ReturnStr(8) = Math.Round(FirstSatSucPressure - 14.7, 0)
+                        ReturnStr(8) = Math.Round(CondPressure - 14.7, 0)
                         ReturnStr(9) = myRound(AuxUsefulCap, 1, RoundingMethod)
                     Else
                         ReturnStr(1) = myRound(FirstCapBTUH, 1, RoundingMethod)  'adjusted capacity
@@ -690,13 +680,13 @@ SkipConvMidDew2:
                         ReturnStr(3) = myRound(FirstAmps, 12, RoundingMethod)
                         ReturnStr(4) = Math.Round(FirstMFlow, 0)
                         ReturnStr(5) = myRound(FirstEER, 5, RoundingMethod)
-                        ReturnStr(6) = Math.Round(ReturnedFCPr, 1)
-                        If (SecondSatSucPressure - 14.7) < 10 Then
-                            ReturnStr(7) = Math.Round(SecondSatSucPressure - 14.7, 1)
+                        ReturnStr(6) = Math.Round(Comp_Eff, 1)
+                        If (SuctPressure - 14.7) < 10 Then
+                            ReturnStr(7) = Math.Round(SuctPressure - 14.7, 1)
                         Else
-                            ReturnStr(7) = Math.Round(SecondSatSucPressure - 14.7, 0)
+                            ReturnStr(7) = Math.Round(SuctPressure - 14.7, 0)
                         End If
-                        ReturnStr(8) = Math.Round(FirstSatSucPressure - 14.7, 0)
+                        ReturnStr(8) = Math.Round(CondPressure - 14.7, 0)
                         ReturnStr(9) = myRound(UsefulCapBTUH, 1, RoundingMethod)
                     End If
 
@@ -704,12 +694,12 @@ SkipConvMidDew2:
                     If blnIncDLT = True And blnFromRatingTable = True Then
                         ' Passes the caller's original Tc, not the bubble or mid-point value Tc
                         ' may now hold.
-                        FirstDLTString = CalcDischargeTemp_(refr, Te, TcForHighModeSearch, SH_Used, SC, ReturnStr(4), ReturnStr(1), ReturnStr(2), ProdType, AmbientTemp, AppCode, Model, False, 0, 0, 0, 0)
+                        FirstDLTString = CalcDischargeTemp_(refr, Te, CallerTc, SH_Used, SC, ReturnStr(4), ReturnStr(1), ReturnStr(2), ProdType, AmbientTemp, AppCode, Model, False, 0, 0, 0, 0)
                         ' The returned string is converted to Double, so a non-numeric result ends
                         ' in the error return.
                         ReturnStr(6) = FirstDLTString
                     Else
-                        ReturnStr(6) = Math.Round(ReturnedFCPr, 1)
+                        ReturnStr(6) = Math.Round(Comp_Eff, 1)
                     End If
 
                 End If

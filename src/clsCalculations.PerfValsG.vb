@@ -25,19 +25,18 @@ ByVal Phase As Integer, ByVal ProdType As String, ByVal CFH As Double, ByVal Env
         Dim Pd_e As Double
         Dim Pd_c As Double
         Dim MFcoeffs() As Double
-        Dim SER As Double
-        Dim en_per_cf_ref As Double
+        Dim LiqEnth As Double
         Dim CapCoeffs() As Double
         Dim WattCoeffs() As Double
         Dim dP_c As Double
-        Dim dp_eC As Double
-        Dim Vapor_Vol_16 As Double
-        Dim Vapor_Vol_15 As Double
+        Dim bP_c As Double
+        Dim RGVapVol As Double
+        Dim SuctGasVapVol As Double
         Dim Sub_Cool_Temp As Double
         Dim T_Bub As Double
         Dim T_Dew As Double
-        Dim BubPress_e As Double
         Dim DewPress_e As Double
+        Dim BubPress_e As Double
         Dim mix_T As Double
         Dim midP_e As Double
         Dim T_Bub_c As Double
@@ -46,7 +45,7 @@ ByVal Phase As Integer, ByVal ProdType As String, ByVal CFH As Double, ByVal Env
         Dim MidDewStore_Te As Double
         Dim Filechars() As String
         Dim CurrAmpCoeffs() As Double
-        Dim Te_Step2 As Double
+        Dim SuctGasTemp As Double
         Dim RestrictionNotes As String
         Dim Enthalpy_SC_C As Double
         Dim BubEnth As Double
@@ -60,24 +59,19 @@ ByVal Phase As Integer, ByVal ProdType As String, ByVal CFH As Double, ByVal Env
         Dim EER As Double
         Dim Enthalpy_e As Double
         Dim Enthalpy_act As Double
-        Dim SCRG As Double
-        Dim NERE As Double
-        Dim Useful_SCRG As Double
+        Dim LiqTemp As Double
         Dim Useful_Capacity As Double
 
         ' Slots 1 to 9 stay 0 unless a branch fills them, so statuses 2 and 4 return zeros for the
         ' performance values.
         Dim Ret_Val(9) As Double
 
-        Dim FoundMulOFF As Integer
 
-        Dim AppPath As String
         Dim Ret_string As String
         CapCoeffs = New Double(10) {}
         WattCoeffs = New Double(10) {}
         MFcoeffs = New Double(10) {}
         CurrAmpCoeffs = New Double(10) {}
-        AppPath = Application.StartupPath
 
         Ret_Val(0) = 1   ' acceptable
 
@@ -118,23 +112,23 @@ ByVal Phase As Integer, ByVal ProdType As String, ByVal CFH As Double, ByVal Env
                     'This is assumed to be providing a Dew Point pressure for 407C,
                     'adjust to mid_point pressure
                     dP_c = objclsRefrigProps.P_Dew(refr, Tc)
-                    dp_eC = objclsRefrigProps.P_Bubble(refr, Tc)
+                    bP_c = objclsRefrigProps.P_Bubble(refr, Tc)
                     ' Mid-point pressure is the mean of dew and bubble pressure: 250 and 230 psia
                     ' give 240.
-                    midP_c = (dP_c + dp_eC) / 2
+                    midP_c = (dP_c + bP_c) / 2
                     Pd_c = midP_c
-                    BubPress_e = objclsRefrigProps.P_Dew(refr, Te)
-                    DewPress_e = objclsRefrigProps.P_Bubble(refr, Te)
-                    midP_e = (BubPress_e + DewPress_e) / 2
+                    DewPress_e = objclsRefrigProps.P_Dew(refr, Te)
+                    BubPress_e = objclsRefrigProps.P_Bubble(refr, Te)
+                    midP_e = (DewPress_e + BubPress_e) / 2
                     Pd_e = midP_e
                     'Convert to mid_point temperature, then subcool to determine enthalpy
                     T_Bub_c = objclsRefrigProps.T_Bubble(refr, dP_c)
                     Sub_Cool_Temp = T_Bub_c - SC
                     Enthalpy_SC_C = objclsRefrigProps.Enthalpy_L(refr, Sub_Cool_Temp)
-                    T_Bub = objclsRefrigProps.T_Bubble(refr, BubPress_e)
-                    T_Dew = objclsRefrigProps.T_Dew(refr, BubPress_e)
+                    T_Bub = objclsRefrigProps.T_Bubble(refr, DewPress_e)
+                    T_Dew = objclsRefrigProps.T_Dew(refr, DewPress_e)
                     BubEnth = objclsRefrigProps.Enthalpy_L(refr, T_Bub)
-                    DewEnth = objclsRefrigProps.Enthalpy_V(refr, T_Dew, BubPress_e)
+                    DewEnth = objclsRefrigProps.Enthalpy_V(refr, T_Dew, DewPress_e)
                     ' Interpolates by enthalpy between bubble and dew temperature. Enthalpies 40,
                     ' 20 and 120 give a fraction of 0.2, so with T_Bub 30 and T_Dew 40, mix_T is
                     ' 32 and mid_T_e is 36. Equal dew and bubble enthalpy divides by zero, which
@@ -142,23 +136,23 @@ ByVal Phase As Integer, ByVal ProdType As String, ByVal CFH As Double, ByVal Env
                     mix_T = (Enthalpy_SC_C - BubEnth) / (DewEnth - BubEnth) * (T_Dew - T_Bub) + T_Bub
                     mid_T_e = (mix_T + (T_Dew)) / 2
                     'Convert the mid_point pressure back to the dew point value and process
-                    Pd_e = objclsRefrigProps.P_Bubble(refr, mid_T_e) + BubPress_e
+                    Pd_e = objclsRefrigProps.P_Bubble(refr, mid_T_e) + DewPress_e
                     Pd_e = Pd_e / 2
                 End If
                 If ConvMid_Dew = True Then
                     dP_c = objclsRefrigProps.P_Dew(refr, Tc)
-                    dp_eC = objclsRefrigProps.P_Bubble(refr, Tc)
-                    midP_c = (dP_c + dp_eC) / 2
-                    BubPress_e = objclsRefrigProps.P_Dew(refr, Te)
+                    bP_c = objclsRefrigProps.P_Bubble(refr, Tc)
+                    midP_c = (dP_c + bP_c) / 2
+                    DewPress_e = objclsRefrigProps.P_Dew(refr, Te)
                     T_Bub_c = objclsRefrigProps.T_Bubble(refr, dP_c)
                     ' Condensing mid-point is the mean of bubble temperature and Tc.
                     mid_T_c = (T_Bub_c + Tc) / 2
                     Sub_Cool_Temp = T_Bub_c - SC
                     Enthalpy_SC_C = objclsRefrigProps.Enthalpy_L(refr, Sub_Cool_Temp)
-                    T_Bub = objclsRefrigProps.T_Bubble(refr, BubPress_e)
-                    T_Dew = objclsRefrigProps.T_Dew(refr, BubPress_e)
+                    T_Bub = objclsRefrigProps.T_Bubble(refr, DewPress_e)
+                    T_Dew = objclsRefrigProps.T_Dew(refr, DewPress_e)
                     BubEnth = objclsRefrigProps.Enthalpy_L(refr, T_Bub)
-                    DewEnth = objclsRefrigProps.Enthalpy_V(refr, T_Dew, BubPress_e)
+                    DewEnth = objclsRefrigProps.Enthalpy_V(refr, T_Dew, DewPress_e)
                     mix_T = (Enthalpy_SC_C - BubEnth) / (DewEnth - BubEnth) * (T_Dew - T_Bub) + T_Bub
                     mid_T_e = (mix_T + (T_Dew)) / 2
                     MidDewStore_Tc = Tc
@@ -237,30 +231,30 @@ NoConvMid_Dew:
             'Option 4 - forward iteration with superheat defined
             '           Should supply return gas superheat value
             If Defaults = "Y" Then
-                ' Te_Step2 is the return gas temperature actually in use. RG_File is the return
+                ' SuctGasTemp is the return gas temperature actually in use. RG_File is the return
                 ' gas temperature the coefficients were rated at.
                 FileFlag = True
                 ' ConstSH is compared without case, and only "Y" or "YES" enable it. It then
                 ' overwrites RG_File with Te + SH_File.
                 If UCase(ConstSH) = "Y" Or UCase(ConstSH) = "YES" Then
                     'option 2 - const superheat
-                    Te_Step2 = Te + SH_File
+                    SuctGasTemp = Te + SH_File
                     RG_File = Te + SH_File
                 Else
                     'Option 1 - superheat read from file
-                    Te_Step2 = RG_File
+                    SuctGasTemp = RG_File
                 End If
             ElseIf Defaults = "RG" Then
-                'option 3 - calculate te_step2 based on RGSH as absolute RG temp
+                'option 3 - calculate SuctGasTemp based on RGSH as absolute RG temp
                 FileFlag = False
-                Te_Step2 = RGSH
+                SuctGasTemp = RGSH
                 If UCase(ConstSH) = "Y" Or UCase(ConstSH) = "YES" Then
                     RG_File = Te + SH_File
                 End If
             ElseIf Defaults = "SH" Then
-                'option 4 - calculate te_step2 based on RGSH as option of superheat
+                'option 4 - calculate SuctGasTemp based on RGSH as option of superheat
                 FileFlag = False
-                Te_Step2 = Te + RGSH
+                SuctGasTemp = Te + RGSH
                 If UCase(ConstSH) = "Y" Or UCase(ConstSH) = "YES" Then
                     RG_File = Te + SH_File
                 End If
@@ -271,7 +265,7 @@ NoConvMid_Dew:
 
             ' Return gas must be at least 5 °F above evaporating. Te 20 °F needs at least 25 °F.
             ' The message converts that limit back to °C for metric.
-            If Te_Step2 < Te + 5 Then
+            If SuctGasTemp < Te + 5 Then
                 If UseMetric Then
                     Ret_string = "Compressor superheat too low.  Return gas temperature must be greater than " & Math.Round(objclsRefrigProps.Cnvrt(Te + 5, "FtoC"), 1)
                 Else
@@ -280,7 +274,6 @@ NoConvMid_Dew:
                 Ret_Val(0) = 4
             Else
                 'Acceptable superheat value, begin iterations
-                FoundMulOFF = -1
                 RestrictionNotes = ""
                 'Initialize coefficient arrays
                 Filechars = cc.Split("|")
@@ -318,41 +311,41 @@ NoConvMid_Dew:
                     'This is assumed to be providing a Dew Point pressure for 407C,
                     'adjust to mid_point pressure
                     dP_c = objclsRefrigProps.P_Dew(refr, Tc)
-                    dp_eC = objclsRefrigProps.P_Bubble(refr, Tc)
-                    midP_c = (dP_c + dp_eC) / 2
+                    bP_c = objclsRefrigProps.P_Bubble(refr, Tc)
+                    midP_c = (dP_c + bP_c) / 2
                     Pd_c = midP_c
-                    BubPress_e = objclsRefrigProps.P_Dew(refr, Te)
-                    DewPress_e = objclsRefrigProps.P_Bubble(refr, Te)
-                    midP_e = (BubPress_e + DewPress_e) / 2
+                    DewPress_e = objclsRefrigProps.P_Dew(refr, Te)
+                    BubPress_e = objclsRefrigProps.P_Bubble(refr, Te)
+                    midP_e = (DewPress_e + BubPress_e) / 2
                     Pd_e = midP_e
                     'Convert to mid_point temperature, then subcool to determine enthalpy
                     T_Bub_c = objclsRefrigProps.T_Bubble(refr, dP_c)
                     Sub_Cool_Temp = T_Bub_c - SC
                     Enthalpy_SC_C = objclsRefrigProps.Enthalpy_L(refr, Sub_Cool_Temp)
-                    T_Bub = objclsRefrigProps.T_Bubble(refr, BubPress_e)
-                    T_Dew = objclsRefrigProps.T_Dew(refr, BubPress_e)
+                    T_Bub = objclsRefrigProps.T_Bubble(refr, DewPress_e)
+                    T_Dew = objclsRefrigProps.T_Dew(refr, DewPress_e)
                     BubEnth = objclsRefrigProps.Enthalpy_L(refr, T_Bub)
-                    DewEnth = objclsRefrigProps.Enthalpy_V(refr, T_Dew, BubPress_e)
+                    DewEnth = objclsRefrigProps.Enthalpy_V(refr, T_Dew, DewPress_e)
                     mix_T = (Enthalpy_SC_C - BubEnth) / (DewEnth - BubEnth) * (T_Dew - T_Bub) + T_Bub
                     mid_T_e = (mix_T + (T_Dew)) / 2
                     'Convert the mid_point pressure back to the dew point value and process
-                    Pd_e = objclsRefrigProps.P_Bubble(refr, mid_T_e) + BubPress_e
+                    Pd_e = objclsRefrigProps.P_Bubble(refr, mid_T_e) + DewPress_e
                     Pd_e = Pd_e / 2
                 End If
 
                 If ConvMid_Dew = True Then
                     dP_c = objclsRefrigProps.P_Dew(refr, Tc)
-                    dp_eC = objclsRefrigProps.P_Bubble(refr, Tc)
-                    midP_c = (dP_c + dp_eC) / 2
-                    BubPress_e = objclsRefrigProps.P_Dew(refr, Te)
+                    bP_c = objclsRefrigProps.P_Bubble(refr, Tc)
+                    midP_c = (dP_c + bP_c) / 2
+                    DewPress_e = objclsRefrigProps.P_Dew(refr, Te)
                     T_Bub_c = objclsRefrigProps.T_Bubble(refr, dP_c)
                     mid_T_c = (T_Bub_c + Tc) / 2
                     Sub_Cool_Temp = T_Bub_c - SC
                     Enthalpy_SC_C = objclsRefrigProps.Enthalpy_L(refr, Sub_Cool_Temp)
-                    T_Bub = objclsRefrigProps.T_Bubble(refr, BubPress_e)
-                    T_Dew = objclsRefrigProps.T_Dew(refr, BubPress_e)
+                    T_Bub = objclsRefrigProps.T_Bubble(refr, DewPress_e)
+                    T_Dew = objclsRefrigProps.T_Dew(refr, DewPress_e)
                     BubEnth = objclsRefrigProps.Enthalpy_L(refr, T_Bub)
-                    DewEnth = objclsRefrigProps.Enthalpy_V(refr, T_Dew, BubPress_e)
+                    DewEnth = objclsRefrigProps.Enthalpy_V(refr, T_Dew, DewPress_e)
                     mix_T = (Enthalpy_SC_C - BubEnth) / (DewEnth - BubEnth) * (T_Dew - T_Bub) + T_Bub
                     mid_T_e = (mix_T + (T_Dew)) / 2
                     MidDewStore_Tc = Tc
@@ -379,34 +372,30 @@ NoConvMid_Dew2:
                 ' CLng rounds TestedVolts to a whole number before the lookup.
                 amp_corr = DetermineAmpFactor_(CLng(TestedVolts), Freq, UseVoltCode, Phase, ProdType)
                 Amps = Amps * amp_corr
-                Enthalpy_e = objclsRefrigProps.Enthalpy_V(refr, Te_Step2, Pd_e)
+                Enthalpy_e = objclsRefrigProps.Enthalpy_V(refr, SuctGasTemp, Pd_e)
                 Enthalpy_act = objclsRefrigProps.Enthalpy_V(refr, RG_File, Pd_e)
                 ' Rated suction enthalpy minus capacity per unit mass flow gives the liquid
                 ' enthalpy implied by the rating. For example, 110 - 12000/200 gives 60. A zero
                 ' mass flow gives Infinity rather than an error.
-                SER = Enthalpy_act - Capacity / MFlbhr
+                LiqEnth = Enthalpy_act - Capacity / MFlbhr
                 'Precondition return gas temp
-                SCRG = FindSoln(refr, SER)
+                LiqTemp = FindSoln(refr, LiqEnth)
                 'set subcool temp
-                SCRG = SCRG - SC
-                SER = objclsRefrigProps.Enthalpy_L(refr, SCRG)
-                NERE = Enthalpy_act - SER
-                Vapor_Vol_16 = objclsRefrigProps.Vapor_Vol(refr, RG_File, Pd_e)
-                Vapor_Vol_15 = objclsRefrigProps.Vapor_Vol(refr, Te_Step2, Pd_e)
-                en_per_cf_ref = Capacity / NERE   'en_per_cf_ref is the freon mass flow
-                en_per_cf_ref = en_per_cf_ref * Vapor_Vol_16 / Vapor_Vol_15
+                LiqTemp = LiqTemp - SC
+                LiqEnth = objclsRefrigProps.Enthalpy_L(refr, LiqTemp)
+                RGVapVol = objclsRefrigProps.Vapor_Vol(refr, RG_File, Pd_e)
+                SuctGasVapVol = objclsRefrigProps.Vapor_Vol(refr, SuctGasTemp, Pd_e)
                 ' Mass flow is scaled by the specific volume ratio between rated and actual return
                 ' gas. Volumes of 1.0 and 1.1 scale 200 lb/hr to about 182.
-                MFlbs = MFlbhr * Vapor_Vol_16 / Vapor_Vol_15
+                MFlbs = MFlbhr * RGVapVol / SuctGasVapVol
                 MFlbhr = MFlbs
                 'This code adjusts capacity based on temp and flow difference
-                Capacity = MFlbhr * (Enthalpy_e - SER)
+                Capacity = MFlbhr * (Enthalpy_e - LiqEnth)
                 EER = Capacity / Watts
                 'Determine superheat of useful cooling
-                Useful_SCRG = SCRG
                 ' Same as capacity, but it uses vapor enthalpy at Te + UsefulSH instead of the
                 ' actual return gas.
-                Useful_Capacity = MFlbhr * (objclsRefrigProps.Enthalpy_V(refr, Te + UsefulSH, Pd_e) - SER)
+                Useful_Capacity = MFlbhr * (objclsRefrigProps.Enthalpy_V(refr, Te + UsefulSH, Pd_e) - LiqEnth)
 
                 If UseMetric Then
                     ' Units are compared without case. The default empty CapUnits or MFUnits sends
@@ -434,7 +423,7 @@ NoConvMid_Dew2:
                     End Select
                     ' Metric output reports COP in slot 5 and imperial output reports EER.
                     Ret_Val(5) = myRound(objclsRefrigProps.Cnvrt(EER, "EERtoCOP"), 4, RoundingMethod)
-                    Ret_Val(6) = Math.Round(objclsRefrigProps.Cnvrt(Useful_SCRG, "FtoC"), 1)
+                    Ret_Val(6) = Math.Round(objclsRefrigProps.Cnvrt(LiqTemp, "FtoC"), 1)
                     Ret_Val(7) = Format(Math.Round(objclsRefrigProps.Cnvrt(Pd_e, "PSItoBAR"), 1), "###.0")
                     Ret_Val(8) = Math.Round(objclsRefrigProps.Cnvrt(Pd_c, "PSItoBAR"), 0)
                 Else
@@ -443,7 +432,7 @@ NoConvMid_Dew2:
                     Ret_Val(3) = myRound(Amps, 12, RoundingMethod)
                     Ret_Val(4) = myRound(MFlbhr, 8, RoundingMethod)
                     Ret_Val(5) = myRound(EER, 5, RoundingMethod)
-                    Ret_Val(6) = Math.Round(Useful_SCRG, 1)
+                    Ret_Val(6) = Math.Round(LiqTemp, 1)
                     If Pd_e - 14.7 < 10 Then
                         Ret_Val(7) = Math.Round(Pd_e - 14.7, 1)
                     Else
