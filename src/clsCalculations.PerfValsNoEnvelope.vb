@@ -51,33 +51,31 @@ Partial Public Class clsCalculations
 
         On Error GoTo myErrHandler
 
-        Dim Envy() As Double, d1() As Double, d2() As Double, d3() As Double
+        Dim CapCoeff() As Double, AmpCoeff() As Double, PwrCoeff() As Double, MFlowCoeff() As Double
         Dim extracolumn() As Double
         Dim Capacity As Double, Watts As Double, Amps As Double, MassFlow As Double, EER As Double
         Dim Amps_adj As Double, Cap_Fac As Double, UsefulCap As Double, IsenEff As Double
         Dim Q As Double, Q_FC_SCAsFile As Double, mFlow_FC_SCAsFile As Double, EER_FC As Double
         Dim dhFile As Double, dhRG As Double
-        Dim Psp_Bar As Double, Pdp_Bar As Double, Pr_atom As Double
+        Dim MidPs As Double, MidPc As Double, SuctVapVol As Double
         Dim PD_atT2 As Double, PB_atT2 As Double, PD_atT3 As Double, PB_atT3 As Double
-        Dim Pdd3 As Double, Psd3 As Double, PO_atT3 As Double
+        Dim CondPressure As Double, SuctPressure As Double, TbubbleCond As Double
         Dim SCAsFile As Double, ENTHL1 As Double, ENTHV2 As Double, ENTHV3 As Double
         Dim ENTHLSC As Double, ENTHVFile As Double, h2 As Double, h3 As Double
         Dim hSuct As Double, hDisc As Double, Entr As Double, Tss As Double
         Dim TbSC As Double, t3 As Double, TbDisc As Double, ThdAsFile As Double
         Dim TeMid As Double, TcMid As Double, TeOrig As Double, TcOrig As Double, TeDew As Double
         Dim TsubFile As Double, TsubSC As Double, RG As Double
-        Dim nVb As Double, VbkWatts As Double, vtempDouble As Double
+        Dim VolFlowCFH As Double, FlowRatio As Double, FileVapVol As Double
         Dim idx As Integer, idx1 As Integer, ShortString As String
         Dim DefrostString As String, SatPress_Check As Single
         Dim FileDefaults As Boolean
-        Dim gsPath As String
 
         ' extracolumn(0..9) holds status, capacity, watts, amps, mass flow, EER, isentropic
         ' efficiency, suction pressure, discharge pressure and useful cooling. Each coefficient
         ' array holds up to 11 values.
-        ReDim extracolumn(9), Envy(10), d2(10), d1(10), d3(10)
+        ReDim extracolumn(9), CapCoeff(10), PwrCoeff(10), AmpCoeff(10), MFlowCoeff(10)
 
-        gsPath = System.Windows.Forms.Application.StartupPath
 
         ' Status 1 = normal, 3 = restriction notes shown, 4 = superheat too low. The error result
         ' carries status 0.
@@ -168,7 +166,7 @@ Partial Public Class clsCalculations
                 If Mid(cc, idx1, 1) = "|" Then
                     If Len(ShortString) <> 0 Then
                         idx = idx + 1
-                        Envy(idx) = Microsoft.VisualBasic.Right(ShortString, Len(ShortString) - 1)
+                        CapCoeff(idx) = Microsoft.VisualBasic.Right(ShortString, Len(ShortString) - 1)
                         ShortString = ""
                     End If
                 End If
@@ -180,7 +178,7 @@ Partial Public Class clsCalculations
                 If Mid(ww, idx1, 1) = "|" Then
                     If Len(ShortString) <> 0 Then
                         idx = idx + 1
-                        d2(idx) = Microsoft.VisualBasic.Right(ShortString, Len(ShortString) - 1)
+                        PwrCoeff(idx) = Microsoft.VisualBasic.Right(ShortString, Len(ShortString) - 1)
                         ShortString = ""
                     End If
                 End If
@@ -192,7 +190,7 @@ Partial Public Class clsCalculations
                 If Mid(aa, idx1, 1) = "|" Then
                     If Len(ShortString) <> 0 Then
                         idx = idx + 1
-                        d1(idx) = Microsoft.VisualBasic.Right(ShortString, Len(ShortString) - 1)
+                        AmpCoeff(idx) = Microsoft.VisualBasic.Right(ShortString, Len(ShortString) - 1)
                         ShortString = ""
                     End If
                 End If
@@ -204,7 +202,7 @@ Partial Public Class clsCalculations
                 If Mid(mm, idx1, 1) = "|" Then
                     If Len(ShortString) <> 0 Then
                         idx = idx + 1
-                        d3(idx) = Microsoft.VisualBasic.Right(ShortString, Len(ShortString) - 1)
+                        MFlowCoeff(idx) = Microsoft.VisualBasic.Right(ShortString, Len(ShortString) - 1)
                         ShortString = ""
                     End If
                 End If
@@ -213,10 +211,10 @@ Partial Public Class clsCalculations
 
             If Not refr = "704A" Then
                 'get the saturation pressures
-                Pdd3 = objclsRefrigProps.P_Dew(refr, Tc)
-                Psd3 = objclsRefrigProps.P_Dew(refr, Te) 'psi
+                CondPressure = objclsRefrigProps.P_Dew(refr, Tc)
+                SuctPressure = objclsRefrigProps.P_Dew(refr, Te) 'psi
                 ' -999 is the failure value from P_Dew.
-                If Pdd3 = -999 Or Psd3 = -999 Then
+                If CondPressure = -999 Or SuctPressure = -999 Then
                     GoTo myErrHandler
                 End If
             End If
@@ -236,12 +234,12 @@ Partial Public Class clsCalculations
             If refr = "407C" And ConvMid_Dew = False Then
                 PD_atT3 = objclsRefrigProps.P_Dew(refr, Tc)
                 PB_atT3 = objclsRefrigProps.P_Bubble(refr, Tc)
-                Pdp_Bar = (PD_atT3 + PB_atT3) / 2
-                Pdd3 = Pdp_Bar
+                MidPc = (PD_atT3 + PB_atT3) / 2
+                CondPressure = MidPc
                 PD_atT2 = objclsRefrigProps.P_Dew(refr, Te)
                 PB_atT2 = objclsRefrigProps.P_Bubble(refr, Te)
-                Psp_Bar = (PD_atT2 + PB_atT2) / 2
-                Psd3 = Psp_Bar
+                MidPs = (PD_atT2 + PB_atT2) / 2
+                SuctPressure = MidPs
                 TbDisc = objclsRefrigProps.T_Bubble(refr, PD_atT3)
                 ' Tc is treated as a dew temperature. The liquid line temperature is the bubble
                 ' point at that pressure less the subcooling.
@@ -256,14 +254,14 @@ Partial Public Class clsCalculations
                 ' 10, t3 20, fraction 0.25 gives 12.5, so TeMid = (12.5 + 20) / 2 = 16.25.
                 ThdAsFile = (ENTHL1 - ENTHV2) / (h2 - ENTHV2) * (t3 - TbSC) + TbSC
                 TeMid = (ThdAsFile + t3) / 2
-                Psd3 = (objclsRefrigProps.P_Bubble(refr, TeMid) + PD_atT2) / 2
+                SuctPressure = (objclsRefrigProps.P_Bubble(refr, TeMid) + PD_atT2) / 2
             End If
             If ConvMid_Dew = True Then 'work through middle value calculation
                 'Calculate the mid dew/bubble point temperatures for
                 'the condensing and the evaporating side.
                 PD_atT3 = objclsRefrigProps.P_Dew(refr, Tc)
                 PB_atT3 = objclsRefrigProps.P_Bubble(refr, Tc)
-                Pdp_Bar = (PD_atT3 + PB_atT3) / 2
+                MidPc = (PD_atT3 + PB_atT3) / 2
                 PD_atT2 = objclsRefrigProps.P_Dew(refr, Te)
                 TbDisc = objclsRefrigProps.T_Bubble(refr, PD_atT3)
                 TcMid = (TbDisc + Tc) / 2
@@ -287,8 +285,8 @@ Partial Public Class clsCalculations
                 End If
             End If
 
-            Capacity = Calc10(Te, Tc, Envy)
-            Watts = Calc10(Te, Tc, d2)
+            Capacity = Calc10(Te, Tc, CapCoeff)
+            Watts = Calc10(Te, Tc, PwrCoeff)
 
             'HH templates: add the compressor power (as Btu/hr) to the capacity
             If Left(UseTemplate, 2) = "HH" Then
@@ -296,8 +294,8 @@ Partial Public Class clsCalculations
                 ' formed so EER includes it.
                 Capacity = Capacity + (Watts * 3.41)
             End If
-            Amps = Calc10(Te, Tc, d1)
-            MassFlow = Calc10(Te, Tc, d3)
+            Amps = Calc10(Te, Tc, AmpCoeff)
+            MassFlow = Calc10(Te, Tc, MFlowCoeff)
             EER = Capacity / Watts
             ' XEX means no voltage correction.
             If UseVoltCode = "XEX" Then
@@ -311,7 +309,7 @@ Partial Public Class clsCalculations
             ' not from Te. That Te may have been replaced by the mid value.
             If refr = "407C" Then
                 'dew temperature at the suction pressure
-                TeDew = objclsRefrigProps.T_Dew(refr, Psd3)
+                TeDew = objclsRefrigProps.T_Dew(refr, SuctPressure)
                 If Defaults = "Y" Then
                     FileDefaults = True
                     SC = SC_File
@@ -337,52 +335,52 @@ Partial Public Class clsCalculations
                 Else
                     GoTo myErrHandler
                 End If
-                Tc = objclsRefrigProps.T_Bubble(refr, Pdd3)
+                Tc = objclsRefrigProps.T_Bubble(refr, CondPressure)
             End If
             ' Rescale the rated values from the file's return gas and subcooling to the requested
             ' ones. Q is the new enthalpy difference and dhFile is the rated one. Mass flow is
-            ' scaled by the vapour specific volume ratio (file RG over new RG), which is what
-            ' Pr_atom holds here.
+            ' scaled by the vapour specific volume ratio, FileVapVol at file RG over SuctVapVol at
+            ' new RG.
             If Not FileDefaults Then
-                PO_atT3 = objclsRefrigProps.T_Bubble(refr, Pdd3)
-                TsubFile = PO_atT3 - SC_File
-                TsubSC = PO_atT3 - SC
-                ENTHV3 = objclsRefrigProps.Enthalpy_V(refr, RG, Psd3)
-                ENTHVFile = objclsRefrigProps.Enthalpy_V(refr, RG_File, Psd3)
+                TbubbleCond = objclsRefrigProps.T_Bubble(refr, CondPressure)
+                TsubFile = TbubbleCond - SC_File
+                TsubSC = TbubbleCond - SC
+                ENTHV3 = objclsRefrigProps.Enthalpy_V(refr, RG, SuctPressure)
+                ENTHVFile = objclsRefrigProps.Enthalpy_V(refr, RG_File, SuctPressure)
                 h3 = objclsRefrigProps.Enthalpy_L(refr, TsubFile)
                 ENTHLSC = objclsRefrigProps.Enthalpy_L(refr, TsubSC)
                 Q = ENTHV3 - ENTHLSC
                 dhRG = ENTHVFile - ENTHV3
                 dhFile = ENTHVFile - h3
-                vtempDouble = objclsRefrigProps.Vapor_Vol(refr, RG_File, Psd3)
-                Pr_atom = objclsRefrigProps.Vapor_Vol(refr, RG, Psd3)
+                FileVapVol = objclsRefrigProps.Vapor_Vol(refr, RG_File, SuctPressure)
+                SuctVapVol = objclsRefrigProps.Vapor_Vol(refr, RG, SuctPressure)
                 ' Example with CFH = 0: Capacity 10000 / dhFile 100 = 100 lb/hr. Times 1.00/1.05
                 ' gives 95.24 lb/hr, and times Q 105 gives 10000 Btu/hr.
                 If CFH = 0 Then
                     mFlow_FC_SCAsFile = Capacity / dhFile
-                    mFlow_FC_SCAsFile = mFlow_FC_SCAsFile * vtempDouble / Pr_atom
+                    mFlow_FC_SCAsFile = mFlow_FC_SCAsFile * FileVapVol / SuctVapVol
                     Q_FC_SCAsFile = mFlow_FC_SCAsFile * Q
                     EER_FC = Q_FC_SCAsFile / Watts
                     Capacity = Q_FC_SCAsFile
                     MassFlow = mFlow_FC_SCAsFile
                     EER = EER_FC
                 Else
-                    ' nVb is the volume flow at the file suction state. It must stay positive
+                    ' VolFlowCFH is the volume flow at the file suction state. It must stay positive
                     ' after division by CFH, or the result is the error string.
-                    nVb = Capacity / dhFile * vtempDouble
-                    VbkWatts = nVb / CFH 'flow cfh coefficient
-                    If VbkWatts <= 0 Then
+                    VolFlowCFH = Capacity / dhFile * FileVapVol
+                    FlowRatio = VolFlowCFH / CFH 'flow cfh coefficient
+                    If FlowRatio <= 0 Then
                         GoTo myErrHandler
                     End If
-                    Cap_Fac = flowcf(ProdType, refr, RG_File, RG, VbkWatts)
+                    Cap_Fac = flowcf(ProdType, refr, RG_File, RG, FlowRatio)
 
-                    Capacity = VbkWatts * Cap_Fac * Q * CFH / Pr_atom
+                    Capacity = FlowRatio * Cap_Fac * Q * CFH / SuctVapVol
                     MassFlow = Capacity / Q 'lb/hr
                     EER = Capacity / Watts 'EER
                 End If
                 ' Useful cooling uses UsefulSH above Te instead of the actual return gas
                 ' temperature.
-                UsefulCap = MassFlow * (objclsRefrigProps.Enthalpy_V(refr, Te + UsefulSH, Psd3) - ENTHLSC)
+                UsefulCap = MassFlow * (objclsRefrigProps.Enthalpy_V(refr, Te + UsefulSH, SuctPressure) - ENTHLSC)
             Else
                 ' With the file's own conditions, UsefulSH is not applied.
                 UsefulCap = Capacity
@@ -391,17 +389,17 @@ Partial Public Class clsCalculations
             If Not refr = "704A" Then
                 If Not FileDefaults Then
                     ' For 407C the compression is taken between the dew pressures, not the
-                    ' averaged Psd3/Pdd3. PD_atT2 and PD_atT3 are set by both 407C branches above.
+                    ' averaged SuctPressure/CondPressure. PD_atT2 and PD_atT3 are set by both 407C branches above.
                     If refr = "407C" Then
                         Entr = objclsRefrigProps.Entropy_V(refr, RG, PD_atT2)       'Btu/lb F
                         Tss = objclsRefrigProps.T_ps(refr, PD_atT3, Entr)    'F
                         hDisc = objclsRefrigProps.Enthalpy_V(refr, Tss, PD_atT3) ' Btu/lb
                         hSuct = objclsRefrigProps.Enthalpy_V(refr, RG, PD_atT2)      ' Btu/lb
                     Else
-                        Entr = objclsRefrigProps.Entropy_V(refr, RG, Psd3) 'Btu/lb F
-                        Tss = objclsRefrigProps.T_ps(refr, Pdd3, Entr)                        'F
-                        hDisc = objclsRefrigProps.Enthalpy_V(refr, Tss, Pdd3)             ' Btu/lb
-                        hSuct = objclsRefrigProps.Enthalpy_V(refr, RG, Psd3)           ' Btu/lb
+                        Entr = objclsRefrigProps.Entropy_V(refr, RG, SuctPressure) 'Btu/lb F
+                        Tss = objclsRefrigProps.T_ps(refr, CondPressure, Entr)                        'F
+                        hDisc = objclsRefrigProps.Enthalpy_V(refr, Tss, CondPressure)             ' Btu/lb
+                        hSuct = objclsRefrigProps.Enthalpy_V(refr, RG, SuctPressure)           ' Btu/lb
                     End If
                 Else
                     If refr = "407C" Then
@@ -411,11 +409,11 @@ Partial Public Class clsCalculations
 
                         hSuct = objclsRefrigProps.Enthalpy_V(refr, RG_File, PD_atT2)           ' Btu/lb
                     Else
-                        Entr = objclsRefrigProps.Entropy_V(refr, RG_File, Psd3)           'Btu/lb F
-                        Tss = objclsRefrigProps.T_ps(refr, Pdd3, Entr)           'F
-                        hDisc = objclsRefrigProps.Enthalpy_V(refr, Tss, Pdd3)     ' Btu/lb
+                        Entr = objclsRefrigProps.Entropy_V(refr, RG_File, SuctPressure)           'Btu/lb F
+                        Tss = objclsRefrigProps.T_ps(refr, CondPressure, Entr)           'F
+                        hDisc = objclsRefrigProps.Enthalpy_V(refr, Tss, CondPressure)     ' Btu/lb
 
-                        hSuct = objclsRefrigProps.Enthalpy_V(refr, RG_File, Psd3)           ' Btu/lb
+                        hSuct = objclsRefrigProps.Enthalpy_V(refr, RG_File, SuctPressure)           ' Btu/lb
                     End If
                 End If
             End If
@@ -447,8 +445,8 @@ Partial Public Class clsCalculations
                 End Select
                 extracolumn(5) = myRound(objclsRefrigProps.Cnvrt(EER, "EERtoCOP"), 4, RoundingMethod)
                 extracolumn(6) = Math.Round(IsenEff, 1)
-                extracolumn(7) = Format(Math.Round(objclsRefrigProps.Cnvrt(Psd3, "PSItoBAR"), 1), "###.0")
-                extracolumn(8) = Math.Round(objclsRefrigProps.Cnvrt(Pdd3, "PSItoBAR"), 0)
+                extracolumn(7) = Format(Math.Round(objclsRefrigProps.Cnvrt(SuctPressure, "PSItoBAR"), 1), "###.0")
+                extracolumn(8) = Math.Round(objclsRefrigProps.Cnvrt(CondPressure, "PSItoBAR"), 0)
             Else
                 extracolumn(1) = myRound(Capacity, 1, RoundingMethod)
                 extracolumn(2) = myRound(Watts, 9, RoundingMethod)
@@ -458,13 +456,13 @@ Partial Public Class clsCalculations
                 extracolumn(6) = Math.Round(IsenEff, 1)
                 ' Gauge pressure is absolute psi less 14.7. It gets one decimal below 10 psig and
                 ' whole numbers above. Example: 24.0 psia gives 9.3; 60 psia gives 45.
-                If Psd3 - 14.7 < 10 Then
-                    extracolumn(7) = Math.Round(Psd3 - 14.7, 1)
+                If SuctPressure - 14.7 < 10 Then
+                    extracolumn(7) = Math.Round(SuctPressure - 14.7, 1)
                 Else
-                    extracolumn(7) = Math.Round(Psd3 - 14.7, 0)
+                    extracolumn(7) = Math.Round(SuctPressure - 14.7, 0)
                 End If
 
-                extracolumn(8) = Math.Round(Pdd3 - 14.7, 0)
+                extracolumn(8) = Math.Round(CondPressure - 14.7, 0)
                 extracolumn(9) = myRound(UsefulCap, 1, RoundingMethod)
 
             End If
