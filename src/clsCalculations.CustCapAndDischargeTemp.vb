@@ -10,7 +10,7 @@ Partial Public Class clsCalculations
         Dim myCF_Eq() As Double, mypwr_Eq() As Double
         Dim myCF As Double
 
-        Dim mydum1 As String
+        Dim LCaseCapUnits As String
 
         Dim Z As Double
         Dim Temp11 As Double, Temp12 As Double
@@ -18,7 +18,7 @@ Partial Public Class clsCalculations
         Dim tmpstr As String
         Dim Temp1 As Double, Temp32 As Double, Enthalpy4 As Double, dblTmp As Double
 
-        Dim diffFrm21 As Double
+        Dim RatedCap As Double
 
         Dim VP As Double, VT As Double
         Dim VPs As Double, VTs As Double
@@ -85,11 +85,11 @@ Partial Public Class clsCalculations
             Ps = (objclsRefrigProps.P_Bubble(myrefr, Temp11) + VPs) / 2
         End If
 
-        diffFrm21 = Calc10(myTe, myTc, myCF_Eq)
+        RatedCap = Calc10(myTe, myTc, myCF_Eq)
         If myrefr = "704A" Then
             ' For 704A, Format returns text that is converted back to Double, so capacity is
             ' rounded to 1 decimal and power to a whole number.
-            diffFrm21 = Format(Round(diffFrm21, 1), "###.00")
+            RatedCap = Format(Round(RatedCap, 1), "###.00")
         End If
         dblTmp = Calc10(myTe, myTc, mypwr_Eq)
         If myrefr = "704A" Then
@@ -110,7 +110,7 @@ Partial Public Class clsCalculations
             ' The rated flow (rated capacity over rated enthalpy difference) is scaled by the
             ' ratio of rated to new vapour volume. Example: 30000 / 60 = 500, times 1.0 / 1.25 =
             ' 400, and times 70 gives a capacity of 28000.
-            z = diffFrm21 / dblPA
+            z = RatedCap / dblPA
             z = z * dblVapVol / vNewRG
 
             myCap = System.Math.Round(z * dblEnthalpy2, 0)
@@ -119,13 +119,13 @@ Partial Public Class clsCalculations
         End If
 
         If UseMetric = True Then
-            mydum1 = LCase(CapUnits)
+            LCaseCapUnits = LCase(CapUnits)
             ' Matched case-insensitively. Any other unit name leaves capacity at 0, while the
             ' ratio is still converted from EER to COP.
-            If mydum1 = "watts" Then
+            If LCaseCapUnits = "watts" Then
                 ArrCF(1) = objclsRefrigProps.Cnvrt(myCap, "BTUHtoW")
                 ArrCF(1) = myRound(ArrCF(1), 3, RoundingMethod)
-            ElseIf mydum1 = "kcal/hr" Then
+            ElseIf LCaseCapUnits = "kcal/hr" Then
                 ArrCF(1) = objclsRefrigProps.Cnvrt(myCap, "BTUHtokCalh")
                 ArrCF(1) = myRound(ArrCF(1), 2, RoundingMethod)
             End If
@@ -150,20 +150,20 @@ Partial Public Class clsCalculations
         Dim dblX1 As Double, dblX3 As Double, dblTmp As Double, a As Double, b As Double, c As Double, dblPN As Double, dblPN2 As Double
         Dim dblEnthalpy2 As Double, qy0 As Double, dblY_Range As Double
 
-        Dim dumX As String
+        Dim strDisTemp As String
 
         Try
-            dumX = "NA"
+            strDisTemp = "NA"
 
             strRefrigerant = strRefrigerant.Replace("-", "")
 
             If strProductType.ToLower() = "h" And (Model.ToLower.StartsWith("cr") Or Model.ToLower.StartsWith("cs") Or Model.ToLower.StartsWith("cf") Or Model.ToLower.StartsWith("cp")) Then
                 ' Returns before the conversions below, so this path neither converts flow rates
                 ' nor reports °C.
-                dumX = CalcDischargeTemp_Hermetic(strRefrigerant, dblEvapTemp, dblCondTemp, dblRG, dblRefrigerantMassFlowRate, intPower)
-                Return dumX
+                strDisTemp = CalcDischargeTemp_Hermetic(strRefrigerant, dblEvapTemp, dblCondTemp, dblRG, dblRefrigerantMassFlowRate, intPower)
+                Return strDisTemp
             ElseIf (strProductType.ToLower() = "h" And (Model.ToLower.StartsWith("cr") = False) And (Model.ToLower.StartsWith("cs") = False) And (Model.ToLower.StartsWith("cf") = False) And (Model.ToLower.StartsWith("cp") = False)) Then
-                Return dumX
+                Return strDisTemp
             End If
 
             ' These coefficients serve the vapour-injection branch, and the "d" branch overwrites
@@ -221,7 +221,7 @@ Partial Public Class clsCalculations
                 dblPN2 = eta0 + (eta2 * dblX1 ^ 2) + (eta1 * dblTmp ^ 2) + (kappa * dblX3 ^ 2) + (kappa1 * dblX1 * dblTmp) + (d * dblX1 * dblX3) + (Barg * dblTmp * dblX3) + (a * dblX1) + (b * dblTmp) + (c * dblX3)
 
                 ' CInt rounds half to even, so 214.5 becomes 214.
-                dumX = CInt(Temp2 - dblPN2)
+                strDisTemp = CInt(Temp2 - dblPN2)
             Else
                 ' Adds the work per pound of flow: 3000 W × 3.412 / 600 lb/h = 17.06 Btu/lb.
                 Enthalpy2 = Format(Enthalpy1 + ((intPower / dblRefrigerantMassFlowRate) * 3.412), "0.00")
@@ -244,25 +244,25 @@ Partial Public Class clsCalculations
                     dblTmp = Format(((Temp2 - dblAmbientTemp) * ((dblRefrigerantMassFlowRate / 100) ^ (-0.8))), "0.0000")
                     dblX3 = Format((Pressure2 / Pressure1), "0.0000")
                     dblPN2 = eta0 + (eta2 * dblX1 ^ 2) + (eta1 * dblTmp ^ 2) + (kappa * dblX3 ^ 2) + (kappa1 * dblX1 * dblTmp) + (d * dblX1 * dblX3) + (Barg * dblTmp * dblX3) + (a * dblX1) + (b * dblTmp) + (c * dblX3)
-                    dumX = CInt(Temp2 - dblPN2)
+                    strDisTemp = CInt(Temp2 - dblPN2)
                 Else
                     ' Flow is raised to the -0.8 power, so 100 lb/h gives 0.0251 before dividing
                     ' by qy0.
                     dblPN2 = Format(((dblRefrigerantMassFlowRate ^ (-0.8)) / qy0), "0.000")
                     dblTmp = Format((Temp2 - dblAmbientTemp), "0.0")
                     dblPN = (2.6564 * dblTmp * dblPN2) + 1.428
-                    dumX = CInt(Temp2 - dblPN)
+                    strDisTemp = CInt(Temp2 - dblPN)
                 End If
             End If
 
-            ' dumX holds °F up to this point.
+            ' strDisTemp holds °F up to this point.
             If blnIsMetricForDischargeTemp Then
-                dumX = Math.Round(objclsRefrigProps.Cnvrt(CDbl(dumX), "FtoC"), 0)
+                strDisTemp = Math.Round(objclsRefrigProps.Cnvrt(CDbl(strDisTemp), "FtoC"), 0)
             End If
 
-            dumX = FormatNumber(dumX, 1)
+            strDisTemp = FormatNumber(strDisTemp, 1)
 
-            CalcDischargeTemp_ = dumX
+            CalcDischargeTemp_ = strDisTemp
         Catch ex As Exception
             Return "N/A"
         End Try
@@ -273,7 +273,7 @@ Partial Public Class clsCalculations
 
         Try
             Dim dblEnthalpy As Double, dblEnthalpy2 As Double, dblTemp1 As Double, dblTemp2 As Double, dblPres2 As Double
-            Dim dumX As String = "NA"
+            Dim strDisTemp As String = "NA"
             Dim strStatus As String = "E"
             Dim dblRetval As String = "A"
 
@@ -283,9 +283,9 @@ Partial Public Class clsCalculations
             dblEnthalpy2 = Format(dblEnthalpy + ((intPower / dblRefrigerantMassFlowRate) * 3.412), "0.00")
             dblPres2 = Format(objclsRefrigProps.P_Dew(strRefrigerant, dblCondTemp), "0.00")
             dblTemp2 = Format(objclsRefrigProps.T_pe(dblPres2, dblEnthalpy2, strRefrigerant, dblTmp), "0.00")
-            dumX = dblTemp2 - ((3.1798 * (dblTemp2 - 95) * (dblRefrigerantMassFlowRate ^ (-0.8))) / dblTmp) - 2.3427
-            dumX = FormatNumber(dumX, 1)
-            Return dumX
+            strDisTemp = dblTemp2 - ((3.1798 * (dblTemp2 - 95) * (dblRefrigerantMassFlowRate ^ (-0.8))) / dblTmp) - 2.3427
+            strDisTemp = FormatNumber(strDisTemp, 1)
+            Return strDisTemp
         Catch ex As Exception
             Return "N/A"
         End Try

@@ -166,12 +166,10 @@ Option Explicit On
 		Dim blanks As Boolean
 		Dim tmpVoltCodes As String
 		Dim Count As Integer
-		Dim dump As String
 		Dim blnSentZB_RFT_KVE_RRT_AF_AR As Boolean
 		Dim sRet As String
 		Dim strReturnData As String
 
-		dump = ""
 		data = Nothing
 		Voltage = Nothing
 		' blanks is False and never reassigned, so ModelBoxVoltageValues is always called.

@@ -682,13 +682,11 @@ Entropy_V_Err:
         ' Extra declarations/functions for REFPROP calls.
         Dim hfld As String
         Dim refprop_directory As Long
-        Dim hnbc As String
         Try
             refprop_directory = RefpropDirectory.Length
             ' The length argument is 255 minus the number of digits in the path length. For
             ' example, a 40-character path gives 255 − 2 = 253.
             Call SETPATHdll(RefpropDirectory, 255 - (refprop_directory.ToString.Length))
-            hnbc = ""
             ' The order of these fluid files fixes the component positions for this setup. nc must
             ' equal the number of files listed, which here is 19.
             hfld = FluidsDirectory & "PROPANE.FLD|" & _
@@ -736,8 +734,6 @@ Entropy_V_Err:
     Public Sub SetRefrigerant10(ByVal RefrigerantName As String, Optional ByVal IsInitRefprop As Boolean = False)
         ' Uses SETMIXTURE for blends and SETFLUIDS for pure refrigerants.
         ' Note: Composition must be set prior to calling this subroutine.
-        Dim refrigerants_reset As Boolean
-
         Dim n As Integer
 
         Try
@@ -746,7 +742,6 @@ Entropy_V_Err:
             ' whenever the input is in Frig's list.
             RefrigerantName = Frig(RefrigerantName)
             Refrigerant_Curr = RefrigerantName
-            refrigerants_reset = False
             If Refrigerant_Prev <> Refrigerant_Curr Then
                 Refrigerant_Prev = Refrigerant_Curr
             End If
@@ -1174,17 +1169,17 @@ Entropy_V_Err:
     End Function
 
     Public Function SuperHeatVolume_(ByVal Temperature As Double, ByVal Pressure As Double) As Double
-        Dim newt As Double
+        Dim NewTemperature As Double
 
-        Dim newt2 As Double
+        Dim NewPressure As Double
 
         Try
 
-            newt = Cnvrt(Temperature, "FtoK")
+            NewTemperature = Cnvrt(Temperature, "FtoK")
 
-            newt2 = Cnvrt(Pressure, "PSItoPA") / 1000
+            NewPressure = Cnvrt(Pressure, "PSItoPA") / 1000
 
-            Call TPFLSHdll(newt, newt2, mf(1), d, Dl, Dv, xliq(1), xvap(1), q, e, h, s, cv, cp, w, ierr, herr, 255)
+            Call TPFLSHdll(NewTemperature, NewPressure, mf(1), d, Dl, Dv, xliq(1), xvap(1), q, e, h, s, cv, cp, w, ierr, herr, 255)
 
             Call WMOLdll(mf(1), wm)
 
