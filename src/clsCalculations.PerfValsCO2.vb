@@ -7,29 +7,29 @@ Partial Public Class clsCalculations
         ' Any exception, such as a non-numeric coefficient or more than ten of them, is caught
         ' here. The function then returns "|0|".
         Try
-            Dim dblKW_Subdef As Double
-            Dim dblBFuel As Double()
-            Dim dblMFuel As Double()
+            Dim dblPower As Double
+            Dim dblAmpCoeff As Double()
+            Dim dblMFlowCoeff As Double()
 
-            Dim dblKW_Mass As Double
-            Dim dblkW_def As Double
+            Dim dblAmps As Double
+            Dim dblIsenPower As Double
             Dim dblMassFlow As Double
             Dim dblSuct As Double
             Dim dblEvap As Double
             Dim dblEvapPress As Double
             Dim dblEER As Double
-            Dim dblHfg As Double
-            Dim dblCOP As Double
-            Dim dblSuckEnth As Double
+            Dim dblCapacity As Double
+            Dim dblIsenEff As Double
+            Dim dblLiqEnth As Double
             Dim dblSuctEnth As Double
             Dim dblSuctEntr As Double
             Dim dblDischEnth As Double
-            Dim dblAvailHfg As Double
-            Dim dblAvailEER As Double
+            Dim dblAvailCap As Double
+            Dim dblHeatRejection As Double
 
             Dim n As Integer
             Dim bCapped As Boolean
-            Dim dblMF_CFM() As Double
+            Dim dblPwrCoeff() As Double
             Dim sEnvList As String
 
             ' A return of 1 from outsideEnv_ means the point is outside the envelope, so only the
@@ -143,30 +143,29 @@ Partial Public Class clsCalculations
             End If
 
 
-            ReDim dblMF_CFM(9)
-            ReDim dblBFuel(9)
-            ReDim dblMFuel(9)
+            ReDim dblPwrCoeff(9)
+            ReDim dblAmpCoeff(9)
+            ReDim dblMFlowCoeff(9)
 
             Dim Arr() As String
 
             ' Coefficient strings start and end with "|". So "|1|2|3|" splits into "", "1", "2",
             ' "3", "" and fills indexes 0 to 2. Unused slots of the ten stay 0.
             Arr = ww.Split("|"c)
-            Arr = ww.Split("|"c)
 
             Dim i As Integer
             For i = 1 To UBound(Arr) - 1
-                dblMF_CFM(i - 1) = CDbl(Arr(i))
+                dblPwrCoeff(i - 1) = CDbl(Arr(i))
             Next i
 
             Arr = aa.Split("|"c)
             For i = 1 To UBound(Arr) - 1
-                dblBFuel(i - 1) = CDbl(Arr(i))
+                dblAmpCoeff(i - 1) = CDbl(Arr(i))
             Next i
 
             Arr = mm.Split("|"c)
             For i = 1 To UBound(Arr) - 1
-                dblMFuel(i - 1) = CDbl(Arr(i))
+                dblMFlowCoeff(i - 1) = CDbl(Arr(i))
             Next i
 
             dblEvap = dblEvapTemp
@@ -187,9 +186,9 @@ Partial Public Class clsCalculations
             End If
 
             'UKW etc :
-            dblKW_Subdef = Calc10(dblEvap, dblDischargePress, dblMF_CFM)
+            dblPower = Calc10(dblEvap, dblDischargePress, dblPwrCoeff)
 
-            dblKW_Mass = Calc10(dblEvap, dblDischargePress, dblBFuel)
+            dblAmps = Calc10(dblEvap, dblDischargePress, dblAmpCoeff)
 
             '*** 03/09/06 *** Original code updated to use variable
             'phase and eliminate ambiguity.
@@ -198,62 +197,62 @@ Partial Public Class clsCalculations
             UseVoltFactor = DetermineAmpFactor_(TestedVolts, Freq, UseVoltCode, phase, ProdType)
 
             ' The voltage factor scales only the current value, not power or mass flow.
-            dblKW_Mass = dblKW_Mass * UseVoltFactor
+            dblAmps = dblAmps * UseVoltFactor
 
-            dblMassFlow = Calc10(dblEvap, dblDischargePress, dblMFuel)
+            dblMassFlow = Calc10(dblEvap, dblDischargePress, dblMFlowCoeff)
 
             dblEvapPress = objclsRefrigProps.P_Dew("744", dblEvapTemp)
             If IsTranscritical Then
                 ' Transcritical: the outlet enthalpy comes from the condensing temperature and
                 ' discharge pressure, and subcooling is ignored.
-                dblSuckEnth = objclsRefrigProps.Enthalpy_V("744", dblCondTemp, dblDischargePress)
+                dblLiqEnth = objclsRefrigProps.Enthalpy_V("744", dblCondTemp, dblDischargePress)
             Else
-                dblSuckEnth = objclsRefrigProps.Enthalpy_L("744", (dblCondTemp - dblSubcooling))
+                dblLiqEnth = objclsRefrigProps.Enthalpy_L("744", (dblCondTemp - dblSubcooling))
             End If
 
             dblSuctEnth = objclsRefrigProps.Enthalpy_V("744", dblRGTemp, dblEvapPress)
 
-            Dim SubdefVolFlow_Cond As Double
-            Dim SubdefVolFlow_Suct As Double
+            Dim dblRatedVapVol As Double
+            Dim dblSuctVapVol As Double
 
-            SubdefVolFlow_Cond = objclsRefrigProps.Vapor_Vol("R744", dblSuct, dblEvapPress)
-            SubdefVolFlow_Suct = objclsRefrigProps.Vapor_Vol("R744", dblRGTemp, dblEvapPress)
+            dblRatedVapVol = objclsRefrigProps.Vapor_Vol("R744", dblSuct, dblEvapPress)
+            dblSuctVapVol = objclsRefrigProps.Vapor_Vol("R744", dblRGTemp, dblEvapPress)
 
             ' Mass flow rated at the file suction temperature is scaled by the ratio of specific
             ' volumes. If vapour at the actual return gas is 10% less dense, mass flow falls by
             ' about 9%.
-            dblMassFlow = dblMassFlow * SubdefVolFlow_Cond / SubdefVolFlow_Suct
+            dblMassFlow = dblMassFlow * dblRatedVapVol / dblSuctVapVol
 
             ' Capacity in Btu/h is mass flow times the enthalpy rise. EER is that capacity per
             ' watt of power.
-            dblHfg = dblMassFlow * (dblSuctEnth - dblSuckEnth)
-            dblEER = (dblHfg / dblKW_Subdef)
+            dblCapacity = dblMassFlow * (dblSuctEnth - dblLiqEnth)
+            dblEER = (dblCapacity / dblPower)
 
             dblSuctEntr = objclsRefrigProps.Entropy_V("744", dblRGTemp, dblEvapPress)
             dblDischEnth = objclsRefrigProps.E_ps(dblDischargePress, dblSuctEntr, "744")
 
             ' 3.413 Btu/h per W. For example, 100 lb/h × 34.13 Btu/lb isentropic rise / 3.413 =
-            ' 1000 W. dblCOP is that power as a percent of the rated power.
-            dblKW_def = dblMassFlow * (dblDischEnth - dblSuctEnth) / 3.413
-            dblCOP = (dblKW_def / dblKW_Subdef) * 100
+            ' 1000 W. dblIsenEff is that power as a percent of the rated power.
+            dblIsenPower = dblMassFlow * (dblDischEnth - dblSuctEnth) / 3.413
+            dblIsenEff = (dblIsenPower / dblPower) * 100
             ' Capacity plus power, both in Btu/h.
-            dblAvailEER = dblHfg + (dblKW_Subdef * 3.413)
+            dblHeatRejection = dblCapacity + (dblPower * 3.413)
 
             'overlayed cap & mf calc
             If dblEvapSH = dblSHTemp Then
-                dblAvailHfg = dblHfg
+                dblAvailCap = dblCapacity
             Else
                 Dim dblhSubC As Double
                 Dim dblhSHsuc As Double
 
                 If IsTranscritical Then
-                    dblhSubC = dblSuckEnth
+                    dblhSubC = dblLiqEnth
                 Else
                     ' Saturated liquid at the condensing temperature, with no subcooling applied.
                     dblhSubC = objclsRefrigProps.Enthalpy_L("744", dblCondTemp)
                 End If
                 dblhSHsuc = objclsRefrigProps.Enthalpy_V("744", dblEvapTemp + dblEvapSH, dblEvapPress)
-                dblAvailHfg = dblMassFlow * (dblhSHsuc - dblhSubC)
+                dblAvailCap = dblMassFlow * (dblhSHsuc - dblhSubC)
 
             End If
 
@@ -262,15 +261,15 @@ Partial Public Class clsCalculations
                 ' A capacity unit other than these two leaves the value in Btu/h.
                 Select Case strCapUnit.ToLower
                     Case "watts"
-                        dblHfg = myRound(objclsRefrigProps.Cnvrt(dblHfg, "BTUHtoW"), 3, 1)
-                        dblAvailHfg = myRound(objclsRefrigProps.Cnvrt(dblAvailHfg, "BTUHtoW"), 3, 1)
+                        dblCapacity = myRound(objclsRefrigProps.Cnvrt(dblCapacity, "BTUHtoW"), 3, 1)
+                        dblAvailCap = myRound(objclsRefrigProps.Cnvrt(dblAvailCap, "BTUHtoW"), 3, 1)
                     Case "kcal/hr"
-                        dblHfg = myRound(objclsRefrigProps.Cnvrt(dblHfg, "BTUHtokCalh"), 2, 1)
-                        dblAvailHfg = myRound(objclsRefrigProps.Cnvrt(dblAvailHfg, "BTUHtokCalh"), 2, 1)
+                        dblCapacity = myRound(objclsRefrigProps.Cnvrt(dblCapacity, "BTUHtokCalh"), 2, 1)
+                        dblAvailCap = myRound(objclsRefrigProps.Cnvrt(dblAvailCap, "BTUHtokCalh"), 2, 1)
                 End Select
 
-                dblKW_Subdef = myRound(dblKW_Subdef, 9, 1)
-                dblKW_Mass = myRound(dblKW_Mass, 12, 1)
+                dblPower = myRound(dblPower, 9, 1)
+                dblAmps = myRound(dblAmps, 12, 1)
                 Select Case strMFUnit.ToLower
                     Case "g/s"
                         dblMassFlow = myRound(objclsRefrigProps.Cnvrt(dblMassFlow, "LBHtoGS"), 6, 1)
@@ -280,32 +279,32 @@ Partial Public Class clsCalculations
 
                 dblEER = myRound(objclsRefrigProps.Cnvrt(dblEER, "EERtoCOP"), 4, 1)
 
-                dblCOP = Math.Round(dblCOP, 1)
+                dblIsenEff = Math.Round(dblIsenEff, 1)
                 dblEvapPress = CDbl(VB.Format(Math.Round(objclsRefrigProps.Cnvrt(dblEvapPress, "PSItoBAR"), 1), "###.0"))
                 dblDischargePress = Math.Round(objclsRefrigProps.Cnvrt(dblDischargePress, "PSItoBAR"), 0)
-                ' Field order: status, capacity, power, current, mass flow, EER, dblCOP,
+                ' Field order: status, capacity, power, current, mass flow, EER, dblIsenEff,
                 ' evaporating pressure, discharge pressure, available capacity, heat rejection.
-                Return (sEnvList & Math.Round(dblHfg, 0) & "|" & Math.Round(dblKW_Subdef, 0) & "|" & Math.Round(dblKW_Mass, 1) & "|" & Math.Round(dblMassFlow, 0) & "|" & Math.Round(dblEER, _
-                        2) & "|" & Math.Round(dblCOP, 2) & "|" & Math.Round(dblEvapPress, 1) & "|" & Math.Round(dblDischargePress, 1) & "|" & Math.Round(dblAvailHfg, 0) & "|" & Math.Round( _
-                        dblAvailEER, 0) & "|")
+                Return (sEnvList & Math.Round(dblCapacity, 0) & "|" & Math.Round(dblPower, 0) & "|" & Math.Round(dblAmps, 1) & "|" & Math.Round(dblMassFlow, 0) & "|" & Math.Round(dblEER, _
+                        2) & "|" & Math.Round(dblIsenEff, 2) & "|" & Math.Round(dblEvapPress, 1) & "|" & Math.Round(dblDischargePress, 1) & "|" & Math.Round(dblAvailCap, 0) & "|" & Math.Round( _
+                        dblHeatRejection, 0) & "|")
             Else
 
-                ' The imperial branch leaves the pressures in psi and leaves dblCOP unrounded
+                ' The imperial branch leaves the pressures in psi and leaves dblIsenEff unrounded
                 ' until the final Math.Round.
-                dblHfg = myRound(dblHfg, 1, 1)
+                dblCapacity = myRound(dblCapacity, 1, 1)
 
-                dblKW_Subdef = myRound(dblKW_Subdef, 1, 1)
-                dblKW_Mass = myRound(dblKW_Mass, 1, 1)
+                dblPower = myRound(dblPower, 1, 1)
+                dblAmps = myRound(dblAmps, 1, 1)
 
                 dblMassFlow = myRound(dblMassFlow, 1, 1)
 
                 dblEER = myRound(dblEER, 1, 1)
 
-                dblAvailHfg = myRound(dblAvailHfg, 1, 1)
+                dblAvailCap = myRound(dblAvailCap, 1, 1)
 
-                Return (sEnvList & Math.Round(dblHfg, 0) & "|" & Math.Round(dblKW_Subdef, 0) & "|" & Math.Round(dblKW_Mass, 1) & "|" & Math.Round(dblMassFlow, 0) & "|" & Math.Round(dblEER, _
-                        2) & "|" & Math.Round(dblCOP, 2) & "|" & Math.Round(dblEvapPress, 1) & "|" & Math.Round(dblDischargePress, 1) & "|" & Math.Round(dblAvailHfg, 0) & "|" & Math.Round( _
-                        dblAvailEER, 0) & "|")
+                Return (sEnvList & Math.Round(dblCapacity, 0) & "|" & Math.Round(dblPower, 0) & "|" & Math.Round(dblAmps, 1) & "|" & Math.Round(dblMassFlow, 0) & "|" & Math.Round(dblEER, _
+                        2) & "|" & Math.Round(dblIsenEff, 2) & "|" & Math.Round(dblEvapPress, 1) & "|" & Math.Round(dblDischargePress, 1) & "|" & Math.Round(dblAvailCap, 0) & "|" & Math.Round( _
+                        dblHeatRejection, 0) & "|")
 
 
             End If

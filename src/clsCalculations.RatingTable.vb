@@ -20,7 +20,7 @@ Partial Public Class clsCalculations
     Optional ByVal UseTemplate As String = "", _
     Optional ByVal RoundingMethod As Integer = 0, Optional ByVal Model As String = "", Optional ByVal IsTranscritical As Boolean = False, Optional ByVal dblDischargePress As Double = 1305.0) As String
 
-        ' Temp and Press take indexes 1 to 20, so Te and Tc may hold at most 20 values each. 20 x
+        ' TeValues and TcValues take indexes 1 to 20, so Te and Tc may hold at most 20 values each. 20 x
         ' 20 = 400 rows fit in strArr.
         Dim TcarrTemp(20) As Double
         Dim strArr(500, 22) As String
@@ -45,12 +45,10 @@ Partial Public Class clsCalculations
         Dim Counter As Integer
         Dim RetVal As Integer
 
-        Dim vaporpress, tempsat As Double
+        Dim EvapTemp, CondTemp As Double
 
-        Dim Temp(20) As Double
-        Dim Press(20) As Double
-
-        Dim StartupPath As String = System.Windows.Forms.Application.StartupPath
+        Dim TeValues(20) As Double
+        Dim TcValues(20) As Double
 
         intCharMarker = 0
         strTemp = ""
@@ -63,7 +61,7 @@ Partial Public Class clsCalculations
             If Mid(Te, intCharMarker, 1) = "|" Then
                 If Len(strTemp) <> 0 Then
                     intTDLMarker = intTDLMarker + 1
-                    Temp(intTDLMarker) = Right(strTemp, Len(strTemp) - 1)
+                    TeValues(intTDLMarker) = Right(strTemp, Len(strTemp) - 1)
                     strTemp = ""
                 End If
             End If
@@ -79,7 +77,7 @@ Partial Public Class clsCalculations
             If Mid(Tc, intCharMarker, 1) = "|" Then
                 If Len(strTemp) <> 0 Then
                     intTDLMarker = intTDLMarker + 1
-                    Press(intTDLMarker) = Right(strTemp, Len(strTemp) - 1)
+                    TcValues(intTDLMarker) = Right(strTemp, Len(strTemp) - 1)
                     strTemp = ""
                 End If
             End If
@@ -141,9 +139,9 @@ Partial Public Class clsCalculations
             For intFirstLoop = CounterTc To 1 Step -1
 
                 If UseMetric Then
-                    dblDEWV = objclsRefrigProps.Cnvrt(Press(intFirstLoop), "CtoF")
+                    dblDEWV = objclsRefrigProps.Cnvrt(TcValues(intFirstLoop), "CtoF")
                 Else
-                    dblDEWV = Press(intFirstLoop)
+                    dblDEWV = TcValues(intFirstLoop)
                 End If
 
                 If refr <> "704A" Then
@@ -162,13 +160,13 @@ Partial Public Class clsCalculations
                         DoubleDel = dblDischargePress
                         If UseMetric = True Then
                             blnIsTc = True
-                            Dim temparray As Double = Press(intFirstLoop)
+                            Dim temparray As Double = TcValues(intFirstLoop)
                             ' Metric CO2 header: from 3 to 30 C the dew pressure is computed,
                             ' converted to bar and rounded to whole bar. The listed temperatures
                             ' above 30 get fixed bar labels. Clearing blnIsTc stops the conversion
                             ' after this block from running on these labels again.
                             If temparray >= 3 AndAlso temparray <= 30 Then
-                                DoubleDel = Math.Round(objclsRefrigProps.P_Dew("744", objclsRefrigProps.Cnvrt(Press(intFirstLoop), "CtoF")), 0)
+                                DoubleDel = Math.Round(objclsRefrigProps.P_Dew("744", objclsRefrigProps.Cnvrt(TcValues(intFirstLoop), "CtoF")), 0)
                                 DoubleDel = objclsRefrigProps.Cnvrt(DoubleDel, "PSItoBAR")
                                 DoubleDel = "(" & Math.Round(DoubleDel - 0, 0) & ")"
                                 blnIsTc = False
@@ -263,7 +261,7 @@ Partial Public Class clsCalculations
                 ' A header entry has the same eleven fields as a data row. It carries -500 in the
                 ' evaporating-temperature slot and the bracketed pressure last. DampersPresent is
                 ' always False here.
-                RatingHeader = RatingHeader & "-500;" & Press(intFirstLoop) & ";" & COMP_LH & ";" & POWER_LH & ";" & CAPT_LH & ";" & EER_LH _
+                RatingHeader = RatingHeader & "-500;" & TcValues(intFirstLoop) & ";" & COMP_LH & ";" & POWER_LH & ";" & CAPT_LH & ";" & EER_LH _
                 & ";" & COP_LH & ";" & strDisplay & ";" & DampersPresent & "; ;" & DoubleDel & "|"
 
             Next
@@ -273,7 +271,7 @@ Partial Public Class clsCalculations
 
         ' FirstHalf "F" keeps only the last five Tc entries, in their original order, and "L"
         ' keeps the entries before them. Example with eight entries a1..a8: the reversal into
-        ' TcarrTemp and the copy back leave Press(1..5) = a4..a8. "F" assumes at least five
+        ' TcarrTemp and the copy back leave TcValues(1..5) = a4..a8. "F" assumes at least five
         ' entries, and the header above still lists every entry.
         If FirstHalf = "F" Then
 
@@ -281,14 +279,14 @@ Partial Public Class clsCalculations
 
             For intSecondLoop = 1 To CounterTc
                 intTDLMarker = intTDLMarker - 1
-                TcarrTemp(intSecondLoop) = Press(intTDLMarker)
+                TcarrTemp(intSecondLoop) = TcValues(intTDLMarker)
             Next intSecondLoop
 
             intTDLMarker = 0
 
             For intSecondLoop = 5 To 1 Step -1
                 intTDLMarker = intTDLMarker + 1
-                Press(intTDLMarker) = TcarrTemp(intSecondLoop)
+                TcValues(intTDLMarker) = TcarrTemp(intSecondLoop)
             Next intSecondLoop
 
             CounterTc = 5
@@ -298,13 +296,13 @@ Partial Public Class clsCalculations
         Counter = 0
 
         ' The outer loop walks condensing entries from last to first and the inner loop walks
-        ' evaporating entries in order, so rows are grouped by condensing temperature. vaporpress
-        ' takes the evaporating value and tempsat the condensing one.
+        ' evaporating entries in order, so rows are grouped by condensing temperature. EvapTemp
+        ' takes the evaporating value and CondTemp the condensing one.
         For intSecondLoop = CounterTc To 1 Step -1
             For intFirstLoop = 1 To CountF
 
-                vaporpress = Temp(intFirstLoop)
-                tempsat = Press(intSecondLoop)
+                EvapTemp = TeValues(intFirstLoop)
+                CondTemp = TcValues(intSecondLoop)
 
                 If AppCode.Trim <> "" Then
                     If AppCode = "LV" Or AppCode = "MV" Or AppCode = "HV" Or AppCode = "HG" Or AppCode = "MM" Or AppCode = "LM" Or AppCode = "HI" Or AppCode = "HE" Or AppCode = "AE" Then
@@ -320,7 +318,7 @@ Partial Public Class clsCalculations
                 ' HG is not in this list. It reaches the branch below, which calls PerfValsG_ only
                 ' when UseTemplate itself starts with "HG".
                 If AppCode = "LV" Or AppCode = "MV" Or AppCode = "HV" Or AppCode = "MM" Or AppCode = "LM" Or AppCode = "HI" Or AppCode = "HE" Or AppCode = "AE" Then
-                    PerfHeader = PerfVals_Vapor1_(vaporpress, tempsat, refr, RGSH, SC, Defaults, ConvMid_Dew, MidDewFlag, UseVoltCode, Freq, SC_File, RG_File, SH_File, ConstSH, cc, ww, aa, mm, SIT_c, TestedVolts, Phase, ProdType, CFH, EnvString, RestrictEnvString, _
+                    PerfHeader = PerfVals_Vapor1_(EvapTemp, CondTemp, refr, RGSH, SC, Defaults, ConvMid_Dew, MidDewFlag, UseVoltCode, Freq, SC_File, RG_File, SH_File, ConstSH, cc, ww, aa, mm, SIT_c, TestedVolts, Phase, ProdType, CFH, EnvString, RestrictEnvString, _
                                                   CondSC, TD, ESH, cmbAutoSC, chkEconomizer, EconBaseRRNo, UseMetric, 0.0, _
                                                   CapUnits, MFUnits, RoundingMethod, Model)
 
@@ -378,7 +376,7 @@ Partial Public Class clsCalculations
                     End While
                 Else
                     If Left(UseTemplate, 2) = "HG" Then
-                        PerfHeader = PerfValsG_(vaporpress, tempsat, refr, RGSH, SC, Defaults, ConvMid_Dew, MidDewFlag,
+                        PerfHeader = PerfValsG_(EvapTemp, CondTemp, refr, RGSH, SC, Defaults, ConvMid_Dew, MidDewFlag,
                                                 UseVoltCode, Freq, SC_File, RG_File, SH_File, ConstSH, cc, ww, aa, mm,
                                                 TestedVolts, Phase, ProdType, CFH, EnvString, RestrictEnvString,
                                                 EnvelopeRestrictionNotes, UseMetric, 0.0, CapUnits, MFUnits, RoundingMethod)
@@ -391,19 +389,19 @@ Partial Public Class clsCalculations
                         ' always takes the second form.
                         If ConstSH = "Y" Or ConstSH = "Yes" Or ConstSH = "yes" Then
                             temp2 = RGSH ' intCondense
-                            temp1 = RGSH + vaporpress ' intEvap
+                            temp1 = RGSH + EvapTemp ' intEvap
                         Else
                             temp1 = RGSH ' intCondense
-                            temp2 = RGSH - vaporpress ' intEvap
+                            temp2 = RGSH - EvapTemp ' intEvap
                         End If
 
                         If Defaults = "RG" Then
                             temp1 = RGSH ' intCondense
 
-                            temp2 = RGSH - vaporpress ' intEvap
+                            temp2 = RGSH - EvapTemp ' intEvap
                         End If
                         PerfHeader = PerfVals_CO2_(TestedVolts, Freq, UseVoltCode, Phase, ProdType, RG_File, SH_File, ConstSH,
-                                                    vaporpress, tempsat, temp2, temp1, SC, ww, aa, mm, temp2, EnvString, RestrictEnvString,
+                                                    EvapTemp, CondTemp, temp2, temp1, SC, ww, aa, mm, temp2, EnvString, RestrictEnvString,
                                               IsTranscritical, dblDischargePress, UseMetric, CapUnits, MFUnits, True, True)
                     Else
                         ' ProdType here is the parameter, which hides the class field of the same
@@ -414,7 +412,7 @@ Partial Public Class clsCalculations
                             ProdType = "D_Correction"
                         End If
 
-                        PerfHeader = PerfVals_(vaporpress, tempsat, refr, RGSH, SC, Defaults, ConvMid_Dew, MidDewFlag, UseVoltCode, Freq, SC_File, RG_File, SH_File, ConstSH, cc, ww, aa, mm, TestedVolts, Phase, ProdType, CFH, EnvString, RestrictEnvString, EnvelopeRestrictionNotes, UseMetric, 0.0, _
+                        PerfHeader = PerfVals_(EvapTemp, CondTemp, refr, RGSH, SC, Defaults, ConvMid_Dew, MidDewFlag, UseVoltCode, Freq, SC_File, RG_File, SH_File, ConstSH, cc, ww, aa, mm, TestedVolts, Phase, ProdType, CFH, EnvString, RestrictEnvString, EnvelopeRestrictionNotes, UseMetric, 0.0, _
                                                        CapUnits, MFUnits, RoundingMethod, UseTemplate)
                         ProdType = strProdType
                     End If
@@ -489,8 +487,8 @@ Partial Public Class clsCalculations
                 If intPerfHeaderInteger = 2 Then
 
 
-                    strArr(Counter, 1) = Temp(intFirstLoop)
-                    strArr(Counter, 2) = Press(intSecondLoop)
+                    strArr(Counter, 1) = TeValues(intFirstLoop)
+                    strArr(Counter, 2) = TcValues(intSecondLoop)
                     strArr(Counter, 3) = " "
                     strArr(Counter, 4) = " "
                     strArr(Counter, 5) = " "
@@ -502,8 +500,8 @@ Partial Public Class clsCalculations
                     strArr(Counter, 11) = "(" & dblDEWMED_LH & ")"
 
                 Else
-                    strArr(Counter, 1) = Temp(intFirstLoop)
-                    strArr(Counter, 2) = Press(intSecondLoop)
+                    strArr(Counter, 1) = TeValues(intFirstLoop)
+                    strArr(Counter, 2) = TcValues(intSecondLoop)
                     strArr(Counter, 3) = COMP_LH
                     strArr(Counter, 4) = POWER_LH
                     strArr(Counter, 5) = CAPT_LH
