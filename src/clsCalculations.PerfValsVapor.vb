@@ -1,6 +1,6 @@
 Partial Public Class clsCalculations
 
-#Region "Calc Function: Creating Curve Fit Equation"
+#Region " PerfVals_Vapor_ "
     ''' <summary>
     ''' Returns one pipe-delimited string whose first field is the status: 1 for a normal result, 2
     ''' for outside the operating limits, 3 from the restricted-envelope check, and 0 for no data.

@@ -670,7 +670,7 @@ RetVoltages:
 	''' </summary>
 	Public Function LiquidTemp(ByVal CT As Double, ByVal ET As Double, ByVal SC As Double, ByVal Ref As String) As String
 		'This function calculates the temperature of the liquid.
-		Dim BPT1, ValueA As Double
+		Dim BPT1, LiqTemp As Double
 		Dim myLiquidTempFormat As String
 		Try
 			If blnMetricUnits Then
@@ -695,19 +695,19 @@ RetVoltages:
 					End If
 				End If
 			End If
-			Dim P1Test As Double
-			P1Test = objclsRefrigProps.P_Dew(Ref, CT)
+			Dim DewPress As Double
+			DewPress = objclsRefrigProps.P_Dew(Ref, CT)
 			' For a blend, this is the bubble temperature at the pressure where the dew
 			' temperature equals CT. SC is then subtracted from it in the caller's units.
-			BPT1 = objclsRefrigProps.T_Bubble(Ref, CDbl(P1Test))
+			BPT1 = objclsRefrigProps.T_Bubble(Ref, DewPress)
 			If blnMetricUnits Then
 				objclsRefrigProps.BPT = objclsRefrigProps.Cnvrt(BPT1, "FtoC")
 				BPT1 = objclsRefrigProps.BPT
 			Else
 				objclsRefrigProps.BPT = BPT1
 			End If
-			ValueA = BPT1 - SC
-			myLiquidTempFormat = Format(Convert.ToDouble(ValueA), "0.0")
+			LiqTemp = BPT1 - SC
+			myLiquidTempFormat = Format(LiqTemp, "0.0")
 			LiquidTemp = myLiquidTempFormat
 		Catch ex As Exception
 		End Try
@@ -720,13 +720,13 @@ RetVoltages:
 		'This function calculates the subcooling.
 		Dim BPT1, SC0 As Double
 		Dim mySubCoolingFormat As String
-		Dim P1Test As Double
+		Dim DewPress As Double
 		Try
 			If blnMetricUnits Then
 				CT = objclsRefrigProps.Cnvrt(CT, "CtoF")
 			End If
-			P1Test = objclsRefrigProps.P_Dew(Ref, CT)
-			BPT1 = objclsRefrigProps.T_Bubble(Ref, CDbl(P1Test))
+			DewPress = objclsRefrigProps.P_Dew(Ref, CT)
+			BPT1 = objclsRefrigProps.T_Bubble(Ref, DewPress)
 			If blnMetricUnits Then
 				objclsRefrigProps.BPT = objclsRefrigProps.Cnvrt(BPT1, "FtoC")
 				BPT1 = objclsRefrigProps.BPT
@@ -734,7 +734,7 @@ RetVoltages:
 				objclsRefrigProps.BPT = BPT1
 			End If
 			SC0 = BPT1 - LT
-			mySubCoolingFormat = Format(Convert.ToDouble(SC0), "0.0")
+			mySubCoolingFormat = Format(SC0, "0.0")
 			SubCooling = mySubCoolingFormat
 		Catch ex As Exception
 		End Try
