@@ -11,7 +11,7 @@ Partial Public Class clsTemplates
         Dim AppLit As String
         ' Bounds 0 to 4 give five slots, but only 0 to 3 are filled: template name, product label,
         ' compressor label and load label. Slot 4 stays Nothing.
-        Dim Pressure_File(4) As String
+        Dim Labels(4) As String
 
         ' Application is compared exactly, with no trim or case folding. Codes other than these
         ' three leave AppLit as Nothing unless Case Else sets it to "0".
@@ -319,11 +319,11 @@ Partial Public Class clsTemplates
                 Comp_lit = "0"
                 AppLit = "0"
         End Select
-        Pressure_File(0) = Temp_File
-        Pressure_File(1) = Prod_lit
-        Pressure_File(2) = Comp_lit
-        Pressure_File(3) = AppLit
-        Return Pressure_File
+        Labels(0) = Temp_File
+        Labels(1) = Prod_lit
+        Labels(2) = Comp_lit
+        Labels(3) = AppLit
+        Return Labels
     End Function
     ''' <summary>
     ''' Product type "Z" is the only family here. Its branches never set AppLit, so slot 3 is
@@ -335,7 +335,7 @@ Partial Public Class clsTemplates
         Dim Prod_lit As String
         Dim Comp_lit As String
         Dim AppLit As String
-        Dim Pressure_File(4) As String
+        Dim Labels(4) As String
 
         Select Case Trim(ProdType)
 
@@ -371,11 +371,11 @@ Partial Public Class clsTemplates
                 AppLit = "0"
         End Select
 
-        Pressure_File(0) = Temp_File
-        Pressure_File(1) = Prod_lit
-        Pressure_File(2) = Comp_lit
-        Pressure_File(3) = AppLit
-        Return Pressure_File
+        Labels(0) = Temp_File
+        Labels(1) = Prod_lit
+        Labels(2) = Comp_lit
+        Labels(3) = AppLit
+        Return Labels
     End Function
     ''' <summary>
     ''' Application comes before Model here, the reverse of HT_Sort's parameter order, so callers
@@ -387,7 +387,7 @@ Partial Public Class clsTemplates
         Dim Prod_lit As String
         Dim Comp_lit As String
         Dim AppLit As String
-        Dim Pressure_File(4) As String
+        Dim Labels(4) As String
 
         ' Only LM sets a load label. Any other mode leaves slot 3 as Nothing.
         If Application = "LM" Then AppLit = "50% LOADED"
@@ -452,10 +452,10 @@ Partial Public Class clsTemplates
                 Comp_lit = "0"
                 AppLit = "0"
         End Select
-        Pressure_File(0) = Temp_File
-        Pressure_File(1) = Prod_lit
-        Pressure_File(2) = Comp_lit
-        Pressure_File(3) = AppLit
-        Return Pressure_File
+        Labels(0) = Temp_File
+        Labels(1) = Prod_lit
+        Labels(2) = Comp_lit
+        Labels(3) = AppLit
+        Return Labels
     End Function
 End Class

@@ -214,7 +214,7 @@ Partial Public Class clsTemplates
     ''' Refrigerant only fills the label text.
     ''' </summary>
     Public Function X2_Sort(ByVal ProdType As String, ByVal Refrigerant As String, ByVal Application As String) As String()
-        Dim Refrigrenvedex, Comptype, Refrigerator, TemplateName As String
+        Dim Refrigrenvedex, Comptype, DrawDiagram, TemplateName As String
         Dim Return_Renamed(4) As String
 
         Select Case Trim(ProdType)
@@ -257,14 +257,14 @@ Partial Public Class clsTemplates
                 TemplateName = "0"
                 Refrigrenvedex = "The Product Type " & Trim(ProdType) & " does not exist."
                 Comptype = "0"
-                Refrigerator = "0"
+                DrawDiagram = "0"
 
         End Select
-        ' Slot 3 (Refrigerator) is set only for an unknown ProdType. On a match it is Nothing.
+        ' Slot 3 (DrawDiagram) is set only for an unknown ProdType. On a match it is Nothing.
         Return_Renamed(0) = TemplateName
         Return_Renamed(1) = Refrigrenvedex
         Return_Renamed(2) = Comptype
-        Return_Renamed(3) = Refrigerator
+        Return_Renamed(3) = DrawDiagram
         X2_Sort = Return_Renamed
 
     End Function
@@ -288,7 +288,7 @@ Partial Public Class clsTemplates
         ' Outputs:
         '    Function returns an array with Template, Refrigerant and Comp info.
         ' ----------------------------------------------------------------------
-        Dim Refrigrenvedex, Comptype, Refrigerator As String
+        Dim Refrigrenvedex, Comptype, DrawDiagram As String
         Dim Return_Renamed(4) As String
         Dim TemplateName As String
 
@@ -312,7 +312,7 @@ Partial Public Class clsTemplates
         Return_Renamed(0) = TemplateName
         Return_Renamed(1) = Refrigrenvedex
         Return_Renamed(2) = Comptype
-        Return_Renamed(3) = Refrigerator
+        Return_Renamed(3) = DrawDiagram
         HR_Sort = Return_Renamed
 
     End Function
