@@ -167,7 +167,7 @@ Option Explicit On
 		Dim tmpVoltCodes As String
 		Dim Count As Integer
 		Dim blnSentZB_RFT_KVE_RRT_AF_AR As Boolean
-		Dim sRet As String
+		Dim OrigRefrigerant As String
 		Dim strReturnData As String
 
 		data = Nothing
@@ -177,7 +177,7 @@ Option Explicit On
 		tmpVoltCodes = "Null"
 		blnSentZB_RFT_KVE_RRT_AF_AR = False
 		'this is to handle ZB*K5 and RFT and RRT and AF and AR in mid dew point
-		sRet = Refrigerant
+		OrigRefrigerant = Refrigerant
 		' Not applies only to the parenthesised model group. So the 407A substitution happens for
 		' 448A, 449A or 450A only when the model matches none of the listed patterns. InStr(...) >
 		' 1 requires the text to sit past the first (or third) character, not at its start.
@@ -186,8 +186,8 @@ Option Explicit On
 			blnSentZB_RFT_KVE_RRT_AF_AR = True
 		End If
 		'this is to handle RST in Dew Point
-		If Model.ToUpper.StartsWith("RST") And (Application = "MD" Or Application = "MT") And (sRet.ToUpper = "448A" Or sRet.ToUpper = "449A") Then
-			Refrigerant = sRet
+		If Model.ToUpper.StartsWith("RST") And (Application = "MD" Or Application = "MT") And (OrigRefrigerant.ToUpper = "448A" Or OrigRefrigerant.ToUpper = "449A") Then
+			Refrigerant = OrigRefrigerant
 			blnSentZB_RFT_KVE_RRT_AF_AR = False
 		End If
 
@@ -292,7 +292,7 @@ Option Explicit On
 		' with the refrigerant name the caller passed, so the caller sees its own refrigerant and
 		' not the template key.
 		If blnSentZB_RFT_KVE_RRT_AF_AR And Not (data(1) Is Nothing) Then
-			data(1) = data(1).Replace("407A", sRet)
+			data(1) = data(1).Replace("407A", OrigRefrigerant)
 		End If
 		' An empty fourth field is written as "Null" so the string always has four leading fields.
 		If data(3) = "" Then
@@ -789,12 +789,12 @@ RetVoltages:
 		End Try
 	End Function
 	''' <summary>
-	''' The local variable shadows the class field, so this call never changes MetricUnits.
+	''' Returns True when the setup succeeded. MetricUnits is left unchanged.
 	''' </summary>
 	Public Function InitializeRefProps() As Boolean
-		Dim blnMetricUnits As Boolean = False
-		objclsRefrigProps.InitializeRefProp10(blnMetricUnits)
-		Return blnMetricUnits
+		Dim blnSuccess As Boolean = False
+		objclsRefrigProps.InitializeRefProp10(blnSuccess)
+		Return blnSuccess
 	End Function
 	''' <summary>
 	''' Blank names are ignored. Hyphens are stripped, so "R-404A" is passed as "R404A".
@@ -1063,12 +1063,12 @@ RetVoltages:
 	End Sub
 
 	''' <summary>
-	''' As with InitializeRefProps, the local shadows the field and MetricUnits is left unchanged.
+	''' As with InitializeRefProps, MetricUnits is left unchanged.
 	''' </summary>
 	Public Function InitializeRefProps_Standard(ByVal Refrigerant As String) As Boolean
-		Dim blnMetricUnits As Boolean = False
-		objclsRefrigProps.InitializeRefProp(Refrigerant, blnMetricUnits)
-		Return blnMetricUnits
+		Dim blnSuccess As Boolean = False
+		objclsRefrigProps.InitializeRefProp(Refrigerant, blnSuccess)
+		Return blnSuccess
 	End Function
 
 	''' <summary>
