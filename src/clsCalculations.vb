@@ -493,7 +493,7 @@ Partial Public Class clsCalculations
         Dim idx As Single
         Dim str As String
         Dim VoltTemp As String
-        Dim first_HP, second_HP, third_HP As Long
+        Dim first_Volt, second_Volt, third_Volt As Long
 
         ' Only the first three characters pick the branch: the third decides between the
         ' exact-string table and parsing a voltage description.
@@ -613,13 +613,13 @@ Partial Public Class clsCalculations
                 Next
 
                 VoltComp = VoltTemp
-                first_HP = 0 'HP #1
-                second_HP = 0 'HP #2
-                third_HP = 0 'HP #3
+                first_Volt = 0 'Volt #1
+                second_Volt = 0 'Volt #2
+                third_Volt = 0 'Volt #3
                 ampfreq = 0
                 ' Tokens "60" and "50" set the frequency, and "1" and "3" set the phase. Any other
                 ' positive number read before a frequency counts as a voltage. For "208/230,3,60"
-                ' the voltages are 208 then 230, giving first_HP 230, second_HP 208 and third_HP
+                ' the voltages are 208 then 230, giving first_Volt 230, second_Volt 208 and third_Volt
                 ' 0. Numbers after the frequency are ignored, and a voltage written exactly as 50,
                 ' 60, 1 or 3 is taken as frequency or phase.
                 Do While Len(Trim(VoltComp)) > 0
@@ -634,20 +634,20 @@ Partial Public Class clsCalculations
                             ampPhase = CLng(str)
                         Case Else
                             If Val(str) > 0 And ampfreq = 0 Then
-                                ' The voltages shift through three slots: first_HP always holds
+                                ' The voltages shift through three slots: first_Volt always holds
                                 ' the newest, older ones move down, and a fourth voltage drops the
                                 ' oldest.
-                                If first_HP = 0 Then
-                                    first_HP = CLng(Val(str))
-                                ElseIf second_HP = 0 Then
+                                If first_Volt = 0 Then
+                                    first_Volt = CLng(Val(str))
+                                ElseIf second_Volt = 0 Then
 
-                                    second_HP = first_HP 'HP #1 is currently stored in first_HP and it must be put into second_HP, because first_HP will be used to store the last number that was read.
-                                    first_HP = CLng(Val(str))
+                                    second_Volt = first_Volt 'Volt #1 is currently stored in first_Volt and it must be put into second_Volt, because first_Volt will be used to store the last number that was read.
+                                    first_Volt = CLng(Val(str))
                                 Else
 
-                                    third_HP = second_HP 'HP #2 is stored in second_HP, and it must move to third_HP because it is impossible to store three numbers at one time.
-                                    second_HP = first_HP 'HP #1 is stored in first_HP and it must be transferred to second_HP.
-                                    first_HP = CLng(Val(str))
+                                    third_Volt = second_Volt 'Volt #2 is stored in second_Volt, and it must move to third_Volt because it is impossible to store three numbers at one time.
+                                    second_Volt = first_Volt 'Volt #1 is stored in first_Volt and it must be transferred to second_Volt.
+                                    first_Volt = CLng(Val(str))
                                 End If
                             End If
                     End Select
@@ -656,11 +656,11 @@ Partial Public Class clsCalculations
                 clsCalcRatingValues = New clsCalc_Ratingvalues
 
                 ' With no voltage found in the description the factor is 1.
-                If (first_HP + second_HP + third_HP = 0) Then
+                If (first_Volt + second_Volt + third_Volt = 0) Then
                     DetermineAmpFactor_ = 1
                 Else
                     ' Arguments go oldest first, so for "208/230" this call receives 0, 208, 230.
-                    DetermineAmpFactor_ = clsCalcRatingValues.DetermineAmpFactor(third_HP, second_HP, first_HP, ampfreq, TestedVoltage)
+                    DetermineAmpFactor_ = clsCalcRatingValues.DetermineAmpFactor(third_Volt, second_Volt, first_Volt, ampfreq, TestedVoltage)
                 End If
             End If
         End If
