@@ -137,16 +137,14 @@ Partial Public Class clsCalculations
             ' they report as -14.7 psig.
             If refr <> "704A" Then
                 If UseMetric = True Then
-                    CondPressure = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt((Tc), "CtoF"))
-                    SuctPressure = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt((Te), "CtoF"))
-                    ' The 407C blocks below work in °F, as the calculation inside the envelope does.
+                    ' The pressures and the 407C blocks below work in °F, as the calculation inside
+                    ' the envelope does.
                     Te = objclsRefrigProps.Cnvrt(Te, "CtoF")
                     Tc = objclsRefrigProps.Cnvrt(Tc, "CtoF")
                     SC = SC * 9 / 5
-                Else
-                    CondPressure = objclsRefrigProps.P_Dew(refr, (Tc))
-                    SuctPressure = objclsRefrigProps.P_Dew(refr, (Te))
                 End If
+                CondPressure = objclsRefrigProps.P_Dew(refr, (Tc))
+                SuctPressure = objclsRefrigProps.P_Dew(refr, (Te))
 
                 ' The "D" flag forces the dew-point conversion path. ConvMid_Dew is ByVal, so the
                 ' caller's value is unchanged.

@@ -91,17 +91,14 @@ ByVal Phase As Integer, ByVal ProdType As String, ByVal CFH As Double, ByVal Env
             ' 704A skips every pressure lookup, so Pd_e and Pd_c stay 0 for it.
             If Not refr = "704A" Then
                 If UseMetric Then
-                    Pd_c = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt(Tc, "CtoF"))
-                    Pd_e = objclsRefrigProps.P_Dew(refr, objclsRefrigProps.Cnvrt(Te, "CtoF"))
-                    ' The 407C blocks below work in °F, as the calculation inside the envelope does.
+                    ' The pressures and the 407C blocks below work in °F, as the calculation inside
+                    ' the envelope does.
                     Te = objclsRefrigProps.Cnvrt(Te, "CtoF")
                     Tc = objclsRefrigProps.Cnvrt(Tc, "CtoF")
                     SC = SC * 9 / 5
-
-                Else
-                    Pd_c = objclsRefrigProps.P_Dew(refr, Tc)
-                    Pd_e = objclsRefrigProps.P_Dew(refr, Te)
                 End If
+                Pd_c = objclsRefrigProps.P_Dew(refr, Tc)
+                Pd_e = objclsRefrigProps.P_Dew(refr, Te)
                 'initialization
                 If refr = "407C" Then
                     ' Flag "D" forces the mid/dew path below and skips the mid-point pressure
