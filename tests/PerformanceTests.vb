@@ -16,13 +16,6 @@ Public Class PerformanceTests
     Private Const MetricEnv As String = "|1;-40;21.1;0|2;10;26.7;0|3;-40;43.3;1|4;10;60;1|"
     Private Const Sit As String = "|40|0|0|0|0|0|0|0|0|0|"
 
-    Private Shared Function Loaded(ByVal refr As String) As clsPerfdll
-        Dim perf As New clsPerfdll()
-        perf.InitializeRefProps()
-        perf.SetRefrigerant(refr)
-        Return perf
-    End Function
-
     Private Shared Function Point(ByVal perf As clsPerfdll, ByVal te As Double, ByVal tc As Double, ByVal rg As Double, ByVal sc As Double,
                                   Optional ByVal cc As String = Cap, Optional ByVal restrict As String = "|", Optional ByVal metric As Boolean = False,
                                   Optional ByVal refr As String = "22") As String()

@@ -8,13 +8,6 @@ Imports Xunit
 ''' </summary>
 Public Class PropertyTests
 
-    Private Shared Function Loaded(ByVal refr As String) As clsPerfdll
-        Dim perf As New clsPerfdll()
-        Assert.True(perf.InitializeRefProps())
-        perf.SetRefrigerant(refr)
-        Return perf
-    End Function
-
     Private Shared Sub Near(ByVal expected As Double, ByVal actual As Double, ByVal share As Double)
         Assert.InRange(actual, expected - Math.Abs(expected) * share, expected + Math.Abs(expected) * share)
     End Sub
